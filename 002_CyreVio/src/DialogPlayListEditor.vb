@@ -233,9 +233,9 @@ Public Class DialogPlayListEditor
 
             ' Only CR splits lines; the trim below strips the LF left at the start of each piece,
             ' so "a.mpg" CR LF "b.jpg" yields "a.mpg" and "b.jpg".
-            strFiles = s.Split(Convert.ToChar(CarriageReturn))
+            strFiles = s.Split(Convert.ToChar(Cr))
             For Each s In strFiles
-                s = s.Trim(Convert.ToChar(CarriageReturn), Convert.ToChar(LineFeed), Convert.ToChar(" "))
+                s = s.Trim(Convert.ToChar(Cr), Convert.ToChar(Lf), Convert.ToChar(" "))
                 ' Blank pieces, such as the leading empty line that Copy writes, are skipped.
                 ' Names with spaces are dropped here without any message.
                 If s.Length Then AddListBoxItem(s)

@@ -22,16 +22,16 @@ Public Class DialogRegister
         Dim t As String
 
         t = "This poduct is not registered. Functionality is limited as follows:" & vbCrLf & vbCrLf & _
-         "Not Registered:  " & EXPIRE_DAYS & " day evaluation, Player limit = 1" & vbCrLf & vbCrLf & _
+         "Not Registered:  " & Main.EXPIRE_DAYS & " day evaluation, Player limit = 1" & vbCrLf & vbCrLf & _
          "Registered:  Unlimited use, Player limit = 50"
 
         If bLimitedMessage = True Then
-            t &= vbCrLf & vbCrLf & EXPIRE_DAYS & " day evaluation period has expired! Functionality further limited. Please register."
+            t &= vbCrLf & vbCrLf & Main.EXPIRE_DAYS & " day evaluation period has expired! Functionality further limited. Please register."
         Else
             If mEvalDaysLeft = 1 Then
-                t &= vbCrLf & vbCrLf & "You have " & mEvalDaysLeft & " day left of the " & EXPIRE_DAYS & " day evaluation period"
+                t &= vbCrLf & vbCrLf & "You have " & mEvalDaysLeft & " day left of the " & Main.EXPIRE_DAYS & " day evaluation period"
             Else
-                t &= vbCrLf & vbCrLf & "You have " & mEvalDaysLeft & " days left of the " & EXPIRE_DAYS & " day evaluation period"
+                t &= vbCrLf & vbCrLf & "You have " & mEvalDaysLeft & " days left of the " & Main.EXPIRE_DAYS & " day evaluation period"
             End If
         End If
 

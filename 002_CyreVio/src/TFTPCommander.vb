@@ -403,7 +403,7 @@ Public Class TFTPCommander
             msgMessage = objTFTP.ParseResponse(bData)
 
             Select Case msgMessage.mType
-                Case TFTPParser.TFTPMessType.ACK
+                Case TFTPParser.TFTPResponse.Ack
                     tmrResend.Enabled = False
                     UpdateStatus("ACK Received: " & msgMessage.mNumber, SL_DEBUG)
                     ' ACK 0 answers the write request, so the first data block goes out here.
@@ -422,7 +422,7 @@ Public Class TFTPCommander
                         SendFile()
                         tmrResend.Enabled = True
                     End If
-                Case TFTPParser.TFTPMessType.Data
+                Case TFTPParser.TFTPResponse.Data
                     UpdateStatus("DATA Received: " & msgMessage.mNumber, SL_DEBUG)
                     ' DATA 1 starts a reception and resets the expected block counter.
                     If msgMessage.mNumber = 1 Then
@@ -463,7 +463,7 @@ Public Class TFTPCommander
                     Else
                         UpdateStatus("Bad Block Disgarded", SL_DEBUG)
                     End If
-                Case TFTPParser.TFTPMessType.Err
+                Case TFTPParser.TFTPResponse.tftpError
                     ' A server error ends whichever transfer is running and reports the server's
                     ' code and text.
                     If bRecv = True Or bSending = True Then
