@@ -45,4 +45,13 @@ Imports ObbeDor
     Private internal_use As Boolean
 
     Private CI As ObbeDor.ObbeDor
+
+    ''' <summary>
+    ''' The key check runs before anything is installed; its InstallException stops the install.
+    ''' </summary>
+    Public Overrides Sub Install(ByVal stateSaver As System.Collections.IDictionary)
+        CI = New ObbeDor.ObbeDor()
+        CI.OnBeforeInstall(Context)
+        MyBase.Install(stateSaver)
+    End Sub
 End Class
