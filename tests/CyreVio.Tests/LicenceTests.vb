@@ -42,8 +42,7 @@ Public Class LicenceTests
                    settings.FLDField = "018825"
                    settings.esd = Date.Today.AddDays(-31).ToBinary()
                    UI.Click("OK")
-                   UI.Handle(Sub(f)
-                                 Dim register As CyreVio.DialogRegister = f
+                   UI.Handle(Of CyreVio.DialogRegister)(Sub(register)
                                  register.tbCustomerID.Text = "someone@example.org"
                                  register.tbProductKey.Text = "ABCDE-12345-ABCDE-12345-ABCDE"
                                  register.btnRegister.PerformClick()

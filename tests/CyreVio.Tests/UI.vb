@@ -11,7 +11,7 @@ Imports System.Threading
 Public Module UI
 
     Private ReadOnly Work As New BlockingCollection(Of Action)
-    Private ReadOnly Replies As New ConcurrentQueue(Of Action(Of Form))
+    Private ReadOnly Replies As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly Handled As New HashSet(Of Form)
 
     ''' <summary>Caption and text of each dialog answered, "caption: text" for a message box.</summary>
@@ -40,23 +40,44 @@ Public Module UI
                      Catch ex As Exception
                          failure = ex
                      End Try
-                     Dim leftOver As Action(Of Form) = Nothing
-                     While Replies.TryDequeue(leftOver)
-                     End While
+                     SyncLock Replies
+                         Replies.Clear()
+                     End SyncLock
                      done.Set()
                  End Sub)
         If Not done.Wait(TimeSpan.FromMinutes(4)) Then Throw New TimeoutException("UI thread hung")
         If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
     End Sub
 
-    ''' <summary>The next dialog shown gets this button clicked.</summary>
-    Public Sub Click(ByVal buttonText As String)
-        Replies.Enqueue(Sub(f) Button(f, buttonText).PerformClick())
+    Private Sub Reply(ByVal fits As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+        SyncLock Replies
+            Replies.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(fits, act))
+        End SyncLock
     End Sub
 
-    ''' <summary>The next dialog shown is handed to this action, which must close it.</summary>
-    Public Sub Handle(ByVal act As Action(Of Form))
-        Replies.Enqueue(act)
+    ''' <summary>The next dialog shown that has this button gets it clicked.</summary>
+    Public Sub Click(ByVal buttonText As String)
+        Reply(Function(f) Button(f, buttonText) IsNot Nothing, Sub(f) Button(f, buttonText).PerformClick())
+    End Sub
+
+    ''' <summary>The next dialog of type T shown is handed to this action, which must close it.</summary>
+    Public Sub Handle(Of T As Form)(ByVal act As Action(Of T))
+        Reply(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
+    End Sub
+
+    ''' <summary>
+    ''' As Handle, once ready holds; the dialog keeps running meanwhile.
+    ''' </summary>
+    Public Sub HandleWhen(Of T As Form)(ByVal ready As Func(Of T, Boolean), ByVal act As Action(Of T))
+        Handle(Of T)(Sub(f)
+                         Dim poll As New System.Windows.Forms.Timer With {.Interval = 100}
+                         AddHandler poll.Tick, Sub()
+                                                   If Not ready(f) Then Return
+                                                   poll.Stop()
+                                                   act(f)
+                                               End Sub
+                         poll.Start()
+                     End Sub)
     End Sub
 
     Public Function Button(ByVal parent As Control, ByVal text As String) As Button
@@ -81,27 +102,32 @@ Public Module UI
     Private Sub WatchDialogs()
         While True
             Thread.Sleep(150)
-            Dim forms As Form()
             Try
-                forms = Application.OpenForms.Cast(Of Form)().ToArray()
-            Catch ex As InvalidOperationException
-                Continue While
+                Handled.RemoveWhere(Function(f) Not f.Visible)
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not Handled.Contains(f) Then Answer(f)
+                Next
+            Catch ex As Exception
+                ' The UI thread changed the forms meanwhile; look again.
             End Try
-            For Each f As Form In forms
-                If Not f.Modal OrElse f.IsDisposed OrElse Not f.Visible OrElse Handled.Contains(f) Then Continue For
-                Handled.Add(f)
-                Dim reply As Action(Of Form) = Nothing
-                If Not Replies.TryDequeue(reply) Then reply = Sub(d) d.Close()
-                Dim dialog As Form = f
-                dialog.BeginInvoke(Sub()
-                                       Dim msgField As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       SyncLock Seen
-                                           Seen.Add(dialog.Text & If(msgField Is Nothing, "", ": " & CStr(msgField.GetValue(dialog))))
-                                       End SyncLock
-                                       reply(dialog)
-                                   End Sub)
-            Next
         End While
+    End Sub
+
+    Private Sub Answer(ByVal dialog As Form)
+        Dim reply As Action(Of Form) = Sub(d) d.Close()
+        SyncLock Replies
+            Dim i As Integer = Replies.FindIndex(Function(r) r.Key(dialog))
+            If i >= 0 Then reply = Replies(i).Value
+            dialog.BeginInvoke(Sub()
+                                   Dim msgField As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                   SyncLock Seen
+                                       Seen.Add(dialog.Text & If(msgField Is Nothing, "", ": " & CStr(msgField.GetValue(dialog))))
+                                   End SyncLock
+                                   reply(dialog)
+                               End Sub)
+            If i >= 0 Then Replies.RemoveAt(i)
+        End SyncLock
+        Handled.Add(dialog)
     End Sub
 
     Public ReadOnly Property MainForm() As CyreVio.Main
