@@ -2,7 +2,7 @@ Public Class HelpTests
 
     <Fact>
     Public Sub P16_HelpFileShipsWithBothTopicsTheCodeNames()
-        Dim programFolder As String = IO.Path.GetDirectoryName(GetType(CyreVio.Main).Assembly.Location)
+        Dim programFolder As String = IO.Path.GetDirectoryName(New Uri(GetType(CyreVio.Main).Assembly.CodeBase).LocalPath)
         Dim helpFile As String = IO.Path.Combine(programFolder, "HelpFiles", "CCMQSHelp.chm")
         Dim content As String = Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(helpFile))
         Assert.StartsWith("ITSF", content)
