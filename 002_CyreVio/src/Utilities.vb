@@ -86,7 +86,8 @@ Public Class Utilities
     Public Shared Function ConvertXMLToDataSet(ByVal xmlData As String) As DataSet
         Try
             Dim xmlDS As New DataSet()
-            Dim stream As StringReader = New StringReader(xmlData)
+            ' ConvertDataSetToXML keeps the byte order mark at the start, which Mono's reader refuses.
+            Dim stream As StringReader = New StringReader(xmlData.TrimStart(ChrW(&HFEFF)))
             ' Load the XmlTextReader from the stream
             Dim xmlrdr As XmlTextReader = New XmlTextReader(stream)
             ' With no resolver, external references in the XML are not fetched.
@@ -176,7 +177,8 @@ Public Class Utilities
         ClearTable(ds)
 
         Try
-            Dim stream As StringReader = New StringReader(xmlData)
+            ' ConvertDataSetToXML keeps the byte order mark at the start, which Mono's reader refuses.
+            Dim stream As StringReader = New StringReader(xmlData.TrimStart(ChrW(&HFEFF)))
 
             ' Load the XmlTextReader from the stream
             Dim xmlrdr As XmlTextReader = New XmlTextReader(stream)

@@ -176,8 +176,9 @@ Public Module UI
         Return xml.Append("</NewDataSet>").ToString()
     End Function
 
+    ''' <summary>"name, IP" of each player node in the tree.</summary>
     Public Function TreePlayers() As List(Of String)
-        Return MainForm.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToList()
+        Return MainForm.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) CType(n.Tag, CyreVio.PlayerObj).ToString()).ToList()
     End Function
 
 End Module
