@@ -80,6 +80,23 @@ Public Module UI
                      End Sub)
     End Sub
 
+    ''' <summary>The next file dialog shown gets this file name typed and Open or Save clicked.</summary>
+    Public Sub ChooseFile(ByVal path As String)
+        Reply(Function(f) f.GetType().Name = "DialogForm",
+              Sub(f)
+                  f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = path
+                  Dim accept As Button = If(Button(f, "Open"), Button(f, "Save"))
+                  accept.PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>A folder of its own for one test's files.</summary>
+    Public Function NewFolder() As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "cyrevio-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
     Public Function Button(ByVal parent As Control, ByVal text As String) As Button
         For Each c As Control In parent.Controls
             If TypeOf c Is Button AndAlso c.Text = text Then Return c
@@ -103,9 +120,8 @@ Public Module UI
         While True
             Thread.Sleep(150)
             Try
-                Handled.RemoveWhere(Function(f) Not f.Visible)
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                    If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not Handled.Contains(f) Then Answer(f)
+                    If f.Modal AndAlso f.Visible AndAlso f.IsHandleCreated AndAlso Not IsHandled(f) Then Answer(f)
                 Next
             Catch ex As Exception
                 ' The UI thread changed the forms meanwhile; look again.
@@ -113,7 +129,25 @@ Public Module UI
         End While
     End Sub
 
+    Private Function IsHandled(ByVal dialog As Form) As Boolean
+        SyncLock Handled
+            Return Handled.Contains(dialog)
+        End SyncLock
+    End Function
+
+    ''' <summary>A dialog is answered once per showing: hiding it makes it answerable again.</summary>
     Private Sub Answer(ByVal dialog As Form)
+        SyncLock Handled
+            Handled.Add(dialog)
+        End SyncLock
+        Dim hidden As EventHandler = Nothing
+        hidden = Sub()
+                     If dialog.Visible Then Return
+                     RemoveHandler dialog.VisibleChanged, hidden
+                     SyncLock Handled
+                         Handled.Remove(dialog)
+                     End SyncLock
+                 End Sub
         Dim reply As Action(Of Form) = Sub(d) d.Close()
         SyncLock Replies
             Dim i As Integer = Replies.FindIndex(Function(r) r.Key(dialog))
@@ -123,11 +157,11 @@ Public Module UI
                                    SyncLock Seen
                                        Seen.Add(dialog.Text & If(msgField Is Nothing, "", ": " & CStr(msgField.GetValue(dialog))))
                                    End SyncLock
+                                   AddHandler dialog.VisibleChanged, hidden
                                    reply(dialog)
                                End Sub)
             If i >= 0 Then Replies.RemoveAt(i)
         End SyncLock
-        Handled.Add(dialog)
     End Sub
 
     Public ReadOnly Property MainForm() As CyreVio.Main
