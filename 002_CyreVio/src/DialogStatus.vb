@@ -68,7 +68,7 @@ Public Class DialogStatus
     ''' again before each reuse. With no title, the caption is spaces.
     ''' </summary>
     Private Sub DialogStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        TextBox1.Text = ""
+        ' The text is kept: the loader's first messages can arrive before the dialog is shown.
         If InitialMessage <> "" Then
             TextBox1.AppendText(InitialMessage & vbNewLine)
         End If
