@@ -54,4 +54,90 @@ Public Class PlayerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub P9_PlayerWithNoStandInEndsWithCommunicationError()
+        UI.Run(Sub()
+                   Dim main As CyreVio.Main = UI.StartMain(UI.Players("Nobody", "127.0.0.9"))
+                   SetPlayList("127.0.0.9", "/nothing/a.mpg")
+                   main.TreeView1.SelectedNode = main.TreeView1.Nodes(0).Nodes(0)
+                   Assert.Contains("Communication Error", StatusOf(Sub() main.btnLoadPlayer.PerformClick()))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub P11_FileManagerListsFilesAndDeletesSelectedThenAll()
+        Dim disk As String = UI.NewFolder()
+        File.WriteAllText(Path.Combine(disk, "x.mpg"), New String("x"c, 2000))
+        File.WriteAllText(Path.Combine(disk, "y.jpg"), "yy")
+        Dim device As New PlayerDevice.PlayerDevice("127.0.0.3", disk, Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players("Stage", "127.0.0.3"))
+                       Dim listed() As String = Nothing, total As String = Nothing, free As String = Nothing
+                       Dim afterSelected As Boolean, afterAll As Boolean
+                       UI.HandleWhen(Of CyreVio.DialogFileManager)(
+                           Function(d) d.OK_Button.Enabled,
+                           Sub(d)
+                               listed = d.lvFilesOnPlayer.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToArray()
+                               total = d.lblTotalSize.Text
+                               free = d.lblFreeSpace.Text
+                               d.lvFilesOnPlayer.SelectedItems.Clear()
+                               d.btnClearSelected.PerformClick()
+                               d.lvFilesOnPlayer.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "x.mpg").Selected = True
+                               d.btnClearSelected.PerformClick()
+                               UI.Pump(20000, Function() d.OK_Button.Enabled AndAlso Not File.Exists(Path.Combine(disk, "x.mpg")))
+                               afterSelected = File.Exists(Path.Combine(disk, "y.jpg"))
+                               UI.Pump(20000, Function() d.btnClearAll.Enabled)
+                               d.btnClearAll.PerformClick()
+                               UI.Pump(20000, Function() d.OK_Button.Enabled AndAlso Not File.Exists(Path.Combine(disk, "y.jpg")))
+                               afterAll = Not File.Exists(Path.Combine(disk, "y.jpg"))
+                               d.OK_Button.PerformClick()
+                           End Sub)
+                       UI.Click("OK")
+                       UI.Click("Yes")
+                       UI.Click("Yes")
+                       main.btnFilemanager.PerformClick()
+                       Assert.Contains("x.mpg 2.00 KB", listed)
+                       Assert.Contains("y.jpg 2 bytes", listed)
+                       Assert.Equal("2.00 KB", total)
+                       Assert.Equal("999 MB", free)
+                       Assert.Contains(UI.Seen, Function(s) s.EndsWith("No Files Selected"))
+                       Assert.True(afterSelected)
+                       Assert.True(afterAll)
+                   End Sub)
+        Finally
+            device.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub P13_ConfigureNowSetsWhatTheProgramNeedsThenFindsNothingToChange()
+        Dim device As New PlayerDevice.PlayerDevice("127.0.0.4", UI.NewFolder(), Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players("Hall", "127.0.0.4"))
+                       Dim runs As New List(Of String)
+                       For i As Integer = 1 To 2
+                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
+                                                                  Sub(d)
+                                                                      runs.Add(d.TextBox1.Text)
+                                                                      d.OK_Button.PerformClick()
+                                                                  End Sub)
+                       Next
+                       UI.Handle(Of CyreVio.DialogConfigure)(Sub(d)
+                                                                 d.btnConfigureNow.PerformClick()
+                                                                 d.btnConfigureNow.PerformClick()
+                                                                 d.OK_Button.PerformClick()
+                                                             End Sub)
+                       main.ConfigurationToolStripMenuItem.PerformClick()
+                       Assert.Contains("now rebooting", runs(0))
+                       Assert.Contains("no changes needed", runs(1))
+                       Assert.Equal({"Single", "HDD", "Standard", "Off"},
+                                    {device.Setting("Play List"), device.Setting("Play List Path"), device.Setting("Play Mode"), device.Setting("Download List")})
+                   End Sub)
+        Finally
+            device.Stop()
+        End Try
+    End Sub
+
 End Class
