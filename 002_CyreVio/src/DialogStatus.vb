@@ -33,11 +33,21 @@ Public Class DialogStatus
     Public Sub SetInitialMessage(ByVal msg As String)
         InitialMessage = msg
     End Sub
+    Private mEarlyMessages As New System.Text.StringBuilder
+    Private mShown As Boolean
+
     ''' <summary>
     ''' Safe to call from a worker thread. Invoke blocks the caller until the text has been appended
     ''' on the UI thread.
     ''' </summary>
     Public Sub AddMessage(ByVal msg As String)
+        ' Before Load the text box may not be touched from the loader's thread; the message waits.
+        SyncLock mEarlyMessages
+            If Not mShown Then
+                mEarlyMessages.Append(msg & vbNewLine)
+                Return
+            End If
+        End SyncLock
         If (InvokeRequired) Then
             Invoke(New AddMessageDelegate(AddressOf AddMessage), msg)
         Else
@@ -68,10 +78,14 @@ Public Class DialogStatus
     ''' again before each reuse. With no title, the caption is spaces.
     ''' </summary>
     Private Sub DialogStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The text is kept: the loader's first messages can arrive before the dialog is shown.
+        TextBox1.Text = ""
         If InitialMessage <> "" Then
             TextBox1.AppendText(InitialMessage & vbNewLine)
         End If
+        SyncLock mEarlyMessages
+            TextBox1.AppendText(mEarlyMessages.ToString())
+            mShown = True
+        End SyncLock
         InitialMessage = ""
         Me.Text = "       "
         If UserTitle <> "" Then
