@@ -46,8 +46,9 @@ Public Class PlayerTests
                        Assert.Equal("/a.mpg" & vbLf & "/pic.jpg 10" & vbLf, File.ReadAllText(Path.Combine(disk, "play.lst")))
                        Dim again As String = StatusOf(Sub() main.btnLoadPlayer.PerformClick())
                        Assert.Contains("No files to download", again)
-                       Dim status As String = StatusOf(Sub() main.btnPlayerStatus.PerformClick())
-                       Assert.Contains("up-to-date", status)
+                       Assert.Contains("is up-to-date with current play list", StatusOf(Sub() main.btnPlayerStatus.PerformClick()))
+                       SetPlayList("127.0.0.2", Path.Combine(source, "a.mpg"))
+                       Assert.Contains("is not up-to-date", StatusOf(Sub() main.btnPlayerStatus.PerformClick()))
                    End Sub)
         Finally
             device.Stop()
@@ -125,6 +126,7 @@ Public Class PlayerTests
                                                                   End Sub)
                        Next
                        UI.Handle(Of CyreVio.DialogConfigure)(Sub(d)
+                                                                 UI.Pump(3000, Function() Not CyreVio.HD300ZXBGLoader.Instance().IsBusy())
                                                                  d.btnConfigureNow.PerformClick()
                                                                  d.btnConfigureNow.PerformClick()
                                                                  d.OK_Button.PerformClick()
@@ -134,6 +136,37 @@ Public Class PlayerTests
                        Assert.Contains("no changes needed", runs(1))
                        Assert.Equal({"Single", "HDD", "Standard", "Off"},
                                     {device.Setting("Play List"), device.Setting("Play List Path"), device.Setting("Play Mode"), device.Setting("Download List")})
+                   End Sub)
+        Finally
+            device.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub P13_ReadFromPlayerFillsTheGridAndSendChangesThePlayersSettings()
+        Dim device As New PlayerDevice.PlayerDevice("127.0.0.5", UI.NewFolder(), Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players("Bar", "127.0.0.5"))
+                       Dim title As String = Nothing, playList As String = Nothing
+                       For i As Integer = 1 To 2
+                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled, Sub(d) d.OK_Button.PerformClick())
+                       Next
+                       UI.Handle(Of CyreVio.DialogConfigure)(Sub(d)
+                                                                 UI.Pump(3000, Function() Not CyreVio.HD300ZXBGLoader.Instance().IsBusy())
+                                                                 d.TabControl1.SelectedIndex = 1
+                                                                 d.btnReadIP.PerformClick()
+                                                                 Dim cfg As CyreVio.HD300ZXConfig = d.PropertyGrid1.SelectedObject
+                                                                 title = cfg.Title
+                                                                 playList = cfg.Play_List
+                                                                 cfg.PC1_Dir = "/share/signs"
+                                                                 d.btnSendIP.PerformClick()
+                                                                 d.OK_Button.PerformClick()
+                                                             End Sub)
+                       main.ConfigurationToolStripMenuItem.PerformClick()
+                       Assert.Equal("IP = 127.0.0.5", title)
+                       Assert.Equal("Off", playList)
+                       Assert.Equal("/share/signs", device.Setting("PC1 Dir"))
                    End Sub)
         Finally
             device.Stop()
