@@ -173,4 +173,42 @@ Public Class PlayerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub P2_IdleStatusShowsThePlayerFound()
+        UI.Run(Sub()
+                   Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.6"))
+                   Dim node As TreeNode = main.TreeView1.Nodes(0).Nodes(0)
+                   UI.Pump(30000, Function() node.ImageIndex = CyreVio.Main.TreeNodeImgIndex.Normal)
+                   Assert.Equal(CyreVio.Main.TreeNodeImgIndex.Normal, CType(node.ImageIndex, CyreVio.Main.TreeNodeImgIndex))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub P3_OkInTheConfigurationOfferConfiguresTheNewPlayer()
+        Dim device As New PlayerDevice.PlayerDevice("127.0.0.7", UI.NewFolder(), Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players())
+                       Dim configured As String = Nothing
+                       UI.Handle(Of CyreVio.DialogAddPlayer)(Sub(d)
+                                                                 d.txtPlayerName.Text = "Door"
+                                                                 d.txtIPAddress.Text = "127.0.0.7"
+                                                                 d.btnAdd.PerformClick()
+                                                                 d.OK_Button.PerformClick()
+                                                             End Sub)
+                       UI.Handle(Of CyreVio.DialogAskNewConfig)(Sub(d) d.OK_Button.PerformClick())
+                       UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
+                                                              Sub(d)
+                                                                  configured = d.TextBox1.Text
+                                                                  d.OK_Button.PerformClick()
+                                                              End Sub)
+                       main.AddRemoveToolStripMenuItem.PerformClick()
+                       Assert.Contains("now rebooting", configured)
+                       Assert.Equal("Single", device.Setting("Play List"))
+                   End Sub)
+        Finally
+            device.Stop()
+        End Try
+    End Sub
+
 End Class
