@@ -12,7 +12,7 @@ Public Class PlayListTests
         Return ed.lstFiles.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
     End Function
 
-    Private Shared Sub Drop(ByVal ed As CyreVio.DialogPlayListEditor, ByVal ParamArray files() As String)
+    Friend Shared Sub Drop(ByVal ed As CyreVio.DialogPlayListEditor, ByVal ParamArray files() As String)
         Dim data As New DataObject(DataFormats.FileDrop, files)
         Dim handler As Reflection.MethodInfo = ed.GetType().GetMethod("lstFiles_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         handler.Invoke(ed, {ed.lstFiles, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})

@@ -211,4 +211,51 @@ Public Class PlayerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub P12_MultiPlayerAssignsLoadsChecksAndConfiguresCheckedPlayers()
+        Dim source As String = UI.NewFolder(), diskA As String = UI.NewFolder(), diskB As String = UI.NewFolder()
+        Dim clip As String = Path.Combine(source, "clip.mpg")
+        File.WriteAllText(clip, "clip")
+        Dim deviceA As New PlayerDevice.PlayerDevice("127.0.0.10", diskA, Factory())
+        Dim deviceB As New PlayerDevice.PlayerDevice("127.0.0.11", diskB, Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players("East", "127.0.0.10", "West", "127.0.0.11"))
+                       Dim runs As New List(Of String)
+                       UI.Handle(Of CyreVio.DialogSelectPlayer)(Sub(d)
+                                                                    d.btnCheckNone.PerformClick()
+                                                                    d.btnLoad.PerformClick()
+                                                                    d.btnCheckAll.PerformClick()
+                                                                    d.btnAssignPlaylist.PerformClick()
+                                                                    d.btnLoad.PerformClick()
+                                                                    d.btnStatus.PerformClick()
+                                                                    d.btnConfigure.PerformClick()
+                                                                    d.OK_Button.PerformClick()
+                                                                End Sub)
+                       UI.Click("OK")
+                       UI.Handle(Of CyreVio.DialogPlayListEditor)(Sub(ed)
+                                                                      PlayListTests.Drop(ed, clip)
+                                                                      ed.btnSaveChanges.PerformClick()
+                                                                  End Sub)
+                       For i As Integer = 1 To 3
+                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
+                                                                  Sub(d)
+                                                                      runs.Add(d.TextBox1.Text)
+                                                                      d.OK_Button.PerformClick()
+                                                                  End Sub)
+                       Next
+                       main.LoadAllPlayersToolStripMenuItem.PerformClick()
+                       Assert.Contains(UI.Seen, Function(s) s.EndsWith("No Players Selected"))
+                       Assert.Equal("clip", File.ReadAllText(Path.Combine(diskA, "clip.mpg")))
+                       Assert.Equal("clip", File.ReadAllText(Path.Combine(diskB, "clip.mpg")))
+                       Assert.Contains("Player ""East"" is up-to-date", runs(1))
+                       Assert.Contains("Player ""West"" is up-to-date", runs(1))
+                       Assert.Equal({"Single", "Single"}, {deviceA.Setting("Play List"), deviceB.Setting("Play List")})
+                   End Sub)
+        Finally
+            deviceA.Stop()
+            deviceB.Stop()
+        End Try
+    End Sub
+
 End Class
