@@ -6,16 +6,24 @@ Public Class PlayerTests
         Return File.ReadAllText(Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(PlayerDevice.PlayerDevice).Assembly.CodeBase).LocalPath), "factory.conf"))
     End Function
 
+    ''' <summary>The next count status dialogs are closed once their operation ends; their texts are returned.</summary>
+    Private Shared Function CollectStatuses(ByVal count As Integer) As List(Of String)
+        Dim runs As New List(Of String)
+        For i As Integer = 1 To count
+            UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
+                                                   Sub(d)
+                                                       runs.Add(d.TextBox1.Text)
+                                                       d.OK_Button.PerformClick()
+                                                   End Sub)
+        Next
+        Return runs
+    End Function
+
     ''' <summary>Runs a player operation whose status dialog ends with OK enabled; returns the dialog's text.</summary>
     Private Shared Function StatusOf(ByVal start As Action) As String
-        Dim shown As String = Nothing
-        UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
-                                               Sub(d)
-                                                   shown = d.TextBox1.Text
-                                                   d.OK_Button.PerformClick()
-                                               End Sub)
+        Dim runs As List(Of String) = CollectStatuses(1)
         start()
-        Return shown
+        Return runs(0)
     End Function
 
     Private Shared Sub SetPlayList(ByVal ip As String, ByVal ParamArray files() As String)
@@ -117,14 +125,7 @@ Public Class PlayerTests
         Try
             UI.Run(Sub()
                        Dim main As CyreVio.Main = UI.StartMain(UI.Players("Hall", "127.0.0.4"))
-                       Dim runs As New List(Of String)
-                       For i As Integer = 1 To 2
-                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
-                                                                  Sub(d)
-                                                                      runs.Add(d.TextBox1.Text)
-                                                                      d.OK_Button.PerformClick()
-                                                                  End Sub)
-                       Next
+                       Dim runs As List(Of String) = CollectStatuses(2)
                        UI.Handle(Of CyreVio.DialogConfigure)(Sub(d)
                                                                  UI.Pump(3000, Function() Not CyreVio.HD300ZXBGLoader.Instance().IsBusy())
                                                                  d.btnConfigureNow.PerformClick()
@@ -149,9 +150,7 @@ Public Class PlayerTests
             UI.Run(Sub()
                        Dim main As CyreVio.Main = UI.StartMain(UI.Players("Bar", "127.0.0.5"))
                        Dim title As String = Nothing, playList As String = Nothing
-                       For i As Integer = 1 To 2
-                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled, Sub(d) d.OK_Button.PerformClick())
-                       Next
+                       CollectStatuses(2)
                        UI.Handle(Of CyreVio.DialogConfigure)(Sub(d)
                                                                  UI.Pump(3000, Function() Not CyreVio.HD300ZXBGLoader.Instance().IsBusy())
                                                                  d.TabControl1.SelectedIndex = 1
@@ -189,7 +188,6 @@ Public Class PlayerTests
         Try
             UI.Run(Sub()
                        Dim main As CyreVio.Main = UI.StartMain(UI.Players())
-                       Dim configured As String = Nothing
                        UI.Handle(Of CyreVio.DialogAddPlayer)(Sub(d)
                                                                  d.txtPlayerName.Text = "Door"
                                                                  d.txtIPAddress.Text = "127.0.0.7"
@@ -197,13 +195,9 @@ Public Class PlayerTests
                                                                  d.OK_Button.PerformClick()
                                                              End Sub)
                        UI.Handle(Of CyreVio.DialogAskNewConfig)(Sub(d) d.OK_Button.PerformClick())
-                       UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
-                                                              Sub(d)
-                                                                  configured = d.TextBox1.Text
-                                                                  d.OK_Button.PerformClick()
-                                                              End Sub)
+                       Dim configured As List(Of String) = CollectStatuses(1)
                        main.AddRemoveToolStripMenuItem.PerformClick()
-                       Assert.Contains("now rebooting", configured)
+                       Assert.Contains("now rebooting", configured(0))
                        Assert.Equal("Single", device.Setting("Play List"))
                    End Sub)
         Finally
@@ -221,7 +215,6 @@ Public Class PlayerTests
         Try
             UI.Run(Sub()
                        Dim main As CyreVio.Main = UI.StartMain(UI.Players("East", "127.0.0.10", "West", "127.0.0.11"))
-                       Dim runs As New List(Of String)
                        UI.Handle(Of CyreVio.DialogSelectPlayer)(Sub(d)
                                                                     d.btnCheckNone.PerformClick()
                                                                     d.btnLoad.PerformClick()
@@ -237,13 +230,7 @@ Public Class PlayerTests
                                                                       PlayListTests.Drop(ed, clip)
                                                                       ed.btnSaveChanges.PerformClick()
                                                                   End Sub)
-                       For i As Integer = 1 To 3
-                           UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.OK_Button.Enabled,
-                                                                  Sub(d)
-                                                                      runs.Add(d.TextBox1.Text)
-                                                                      d.OK_Button.PerformClick()
-                                                                  End Sub)
-                       Next
+                       Dim runs As List(Of String) = CollectStatuses(3)
                        main.LoadAllPlayersToolStripMenuItem.PerformClick()
                        Assert.Contains(UI.Seen, Function(s) s.EndsWith("No Players Selected"))
                        Assert.Equal("clip", File.ReadAllText(Path.Combine(diskA, "clip.mpg")))
