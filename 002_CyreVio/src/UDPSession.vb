@@ -57,13 +57,15 @@ Public Class UDPSession
 
     ''' <summary>
     ''' Receiver is cleared before the socket closes, so the receive error that Close causes is not
-    ''' passed on.
+    ''' passed on. The receiving thread is aborted before the socket closes: Mono's runtime fails
+    ''' when the abort meets the thread while it handles the closed socket's receive errors.
     ''' </summary>
     Public Sub StopSession()
         UdpTimer.Enabled = False
         Receiver = Nothing
-        myUdpClient.Close()
         tReceiver.Abort()
+        tReceiver.Join(1000)
+        myUdpClient.Close()
     End Sub
 
     ''' <summary>
