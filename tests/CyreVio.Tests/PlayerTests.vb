@@ -64,6 +64,33 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
+    Public Sub P9_CancelInTheStatusDialogStopsLoadPlay()
+        Dim source As String = UI.NewFolder()
+        File.WriteAllText(Path.Combine(source, "a.mpg"), "m")
+        Dim device As New PlayerDevice.PlayerDevice("127.0.0.12", UI.NewFolder(), Factory())
+        Try
+            UI.Run(Sub()
+                       Dim main As CyreVio.Main = UI.StartMain(UI.Players("Foyer", "127.0.0.12"))
+                       SetPlayList("127.0.0.12", Path.Combine(source, "a.mpg"))
+                       main.TreeView1.SelectedNode = main.TreeView1.Nodes(0).Nodes(0)
+                       Dim shown As String = Nothing
+                       UI.HandleWhen(Of CyreVio.DialogStatus)(Function(d) d.TextBox1.Text.Contains("Downloading in progress"),
+                                                              Sub(d)
+                                                                  d.btnCancel.PerformClick()
+                                                                  UI.Pump(20000, Function() d.OK_Button.Enabled)
+                                                                  shown = d.TextBox1.Text
+                                                                  d.OK_Button.PerformClick()
+                                                              End Sub)
+                       main.btnLoadPlayer.PerformClick()
+                       Assert.Contains("ERROR: Dowload operation canceled", shown)
+                       Assert.DoesNotContain("Completed Load/Play operation", shown)
+                   End Sub)
+        Finally
+            device.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub P9_PlayerWithNoStandInEndsWithCommunicationError()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Nobody", "127.0.0.9"))
