@@ -422,8 +422,8 @@ Public Class DialogConfigure
 
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim HN As HelpNavigator = HelpNavigator.Topic
-        Help.ShowHelp(Me, Main.HelpProvider1.HelpNamespace, HN, "configuration_utility.htm")
+        ' The keyword overload opens the same topic, and Mono's HelpNavigator overload does nothing.
+        Help.ShowHelp(Me, Main.HelpProvider1.HelpNamespace, "configuration_utility.htm")
     End Sub
 
 End Class

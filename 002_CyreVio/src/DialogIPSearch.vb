@@ -148,7 +148,8 @@ Public Class DialogIPSearch
 
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Help.ShowHelp(Me, My.Forms.Main.HelpProvider1.HelpNamespace, HelpNavigator.Topic, "player_search_utility.htm")
+        ' The keyword overload opens the same topic, and Mono's HelpNavigator overload does nothing.
+        Help.ShowHelp(Me, My.Forms.Main.HelpProvider1.HelpNamespace, "player_search_utility.htm")
     End Sub
 
     Private Sub btnAddPlayers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddPlayers.Click

@@ -10,4 +10,27 @@ Public Class HelpTests
         Assert.Contains("/configuration_utility.htm", content)
     End Sub
 
+    <Fact>
+    Public Sub P16_PlayerSearchHelpButtonOpensTheViewerAtItsTopic()
+        Dim folder As String = UI.NewFolder()
+        Dim viewer As String = IO.Path.Combine(folder, "viewer"), opened As String = IO.Path.Combine(folder, "opened")
+        IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & viewer).WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
+        Try
+            UI.Run(Sub()
+                       UI.StartMain(UI.Players())
+                       UI.Handle(Of CyreVio.DialogIPSearch)(Sub(d)
+                                                                d.btnHelp.PerformClick()
+                                                                UI.Pump(10000, Function() IO.File.Exists(opened))
+                                                                d.btnExit.PerformClick()
+                                                            End Sub)
+                       UI.MainForm.PlayerSearchToolStripMenuItem.PerformClick()
+                   End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
+        End Try
+        Assert.EndsWith("CCMQSHelp.chm::/player_search_utility.htm", IO.File.ReadAllText(opened).Trim())
+    End Sub
+
 End Class
