@@ -192,23 +192,22 @@ Public Class TFTPParser
         End If
 
         'create a data packet of the corect size
-        If lngRead > 0 Then
-            ' Packet length is the 4-byte header plus the bytes read, e.g. 4 + 512 = 516.
-            ReDim bytTemp(4 + lngRead - 1)
-            'create the return packet
-            bytTemp(0) = 0
-            bytTemp(1) = 3
-            ' The block number is big-endian: block 300 gives bytes 1 then 44.
-            bytTemp(2) = ToByte(Left(strBlockNumber, 8))
-            bytTemp(3) = ToByte(Right(strBlockNumber, 8))
-            ' Trimmed so that only the bytes actually read are copied after the header.
-            ReDim Preserve bytData(lngRead - 1)
-            bytData.CopyTo(bytTemp, 4)
-        End If
+        ' Packet length is the 4-byte header plus the bytes read, e.g. 4 + 512 = 516.
+        ReDim bytTemp(4 + lngRead - 1)
+        'create the return packet
+        bytTemp(0) = 0
+        bytTemp(1) = 3
+        ' The block number is big-endian: block 300 gives bytes 1 then 44.
+        bytTemp(2) = ToByte(Left(strBlockNumber, 8))
+        bytTemp(3) = ToByte(Right(strBlockNumber, 8))
+        ' Trimmed so that only the bytes actually read are copied after the header.
+        ReDim Preserve bytData(lngRead - 1)
+        bytData.CopyTo(bytTemp, 4)
 
         'return
         Console.WriteLine("read " & lngRead & " bytes")
-        ' When nothing was read, the five zero bytes set at the start are returned.
+        ' When nothing was read, the packet is the header alone: the empty last block that ends a
+        ' transfer of an exact multiple of 512 bytes.
         CreateDataPacketFromFile = bytTemp
 
     End Function
@@ -567,17 +566,15 @@ Public Class TFTPParser
             If (lngCount = 512) Then Exit For
         Next lngIndex
 
-        'create a data packet of the corect size
-        If lngCount > 0 Then
-            ReDim bytTemp(4 + lngCount - 1)
-            'create the return packet
-            bytTemp(0) = 0
-            bytTemp(1) = 3
-            bytTemp(2) = ToByte(Left(strBlockNumber, 8))
-            bytTemp(3) = ToByte(Right(strBlockNumber, 8))
-            ReDim Preserve bytData(lngCount - 1)
-            bytData.CopyTo(bytTemp, 4)
-        End If
+        'create a data packet of the corect size (the header alone for the empty last block)
+        ReDim bytTemp(4 + lngCount - 1)
+        'create the return packet
+        bytTemp(0) = 0
+        bytTemp(1) = 3
+        bytTemp(2) = ToByte(Left(strBlockNumber, 8))
+        bytTemp(3) = ToByte(Right(strBlockNumber, 8))
+        ReDim Preserve bytData(lngCount - 1)
+        bytData.CopyTo(bytTemp, 4)
 
         'return
         Console.WriteLine("TFTPParser: Write " & lngCount & " bytes")
