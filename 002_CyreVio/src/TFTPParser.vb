@@ -156,7 +156,6 @@ Public Class TFTPParser
         Dim intCount As Integer
         Dim lngRead As Integer
 
-        bytTemp = New Byte() {0, 0, 0, 0, 0}
         If lngBlock > 0 Then
             mvarCurrentBlock = lngBlock
         Else
@@ -544,7 +543,6 @@ Public Class TFTPParser
         Dim lngIndex As Integer
         Dim bytData() As Byte
 
-        bytTemp = New Byte() {0, 0, 0, 0, 0}
         If lngBlock > 0 Then
             mvarCurrentBlock = lngBlock
         Else
