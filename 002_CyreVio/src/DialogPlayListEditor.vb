@@ -216,7 +216,7 @@ Public Class DialogPlayListEditor
 
         Dim s As String
         Dim strFiles() As String
-        If Clipboard.GetDataObject().GetDataPresent(DataFormats.FileDrop) Then
+        If Clipboard.GetDataObject() IsNot Nothing AndAlso Clipboard.GetDataObject().GetDataPresent(DataFormats.FileDrop) Then
 
             ' Display the list of items from the FileDrop format.
             For Each s In CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), Object)
@@ -250,8 +250,8 @@ Public Class DialogPlayListEditor
      Handles ContextMenuStrip1.Opening
         ' Paste is offered only when the clipboard holds files or text, the two formats the Paste
         ' handler reads.
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.FileDrop) Or _
-          Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject IsNot Nothing AndAlso (Clipboard.GetDataObject.GetDataPresent(DataFormats.FileDrop) Or _
+          Clipboard.GetDataObject.GetDataPresent(DataFormats.Text)) Then
             Me.PasteToolStripMenuItem.Enabled = True
         Else
             Me.PasteToolStripMenuItem.Enabled = False

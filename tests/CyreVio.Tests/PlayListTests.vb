@@ -75,6 +75,37 @@ Public Class PlayListTests
     End Sub
 
     <Fact>
+    Public Sub P7_ContextMenuOffersPasteOnlyWhenSomethingIsCopied()
+        Dim folder As String = UI.NewFolder()
+        Dim a As String = MakeFile(folder, "a.mpg"), b As String = MakeFile(folder, "b.mpg")
+        UI.Run(Sub()
+                   Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2"))
+                   Dim offered As New List(Of Boolean)
+                   Dim pasted() As String = Nothing
+                   UI.Handle(Of CyreVio.DialogPlayListEditor)(
+                       Sub(ed)
+                           ed.cbFullPath.Checked = False
+                           Clipboard.Clear()
+                           ed.ContextMenuStrip1.Show(ed.lstFiles, 5, 5)
+                           offered.Add(ed.PasteToolStripMenuItem.Enabled)
+                           ed.ContextMenuStrip1.Close()
+                           Drop(ed, a, b)
+                           ed.lstFiles.SetSelected(0, True)
+                           ed.CopyToolStripMenuItem.PerformClick()
+                           ed.ContextMenuStrip1.Show(ed.lstFiles, 5, 5)
+                           offered.Add(ed.PasteToolStripMenuItem.Enabled)
+                           ed.PasteToolStripMenuItem.PerformClick()
+                           pasted = Shown(ed)
+                           ed.btnClearAll.PerformClick()
+                           ed.btnCancel.PerformClick()
+                       End Sub)
+                   main.btnEditPlayList.PerformClick()
+                   Assert.Equal({False, True}, offered)
+                   Assert.Equal({"a.mpg", "b.mpg", "a.mpg"}, pasted)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub P7_SaveOpenAndDiscardChanges()
         Dim folder As String = UI.NewFolder()
         Dim a As String = MakeFile(folder, "a.mpg")
