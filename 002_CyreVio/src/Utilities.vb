@@ -152,8 +152,8 @@ Public Class Utilities
     ''' Accepts 1 to 65535.
     ''' </summary>
     Public Shared Function ValidatePort(ByVal portstr As String) As Boolean
-        If Char.IsDigit(portstr) Then
-            Dim port As Integer = CInt(portstr)
+        Dim port As Integer
+        If Integer.TryParse(portstr, Globalization.NumberStyles.None, Nothing, port) Then
             If port > 65535 Or port < 1 Then Return False
             Return True
         Else

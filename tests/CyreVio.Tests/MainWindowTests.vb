@@ -123,6 +123,8 @@ Public Class MainWindowTests
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    UI.Handle(Of CyreVio.DialogSetup)(Sub(d)
+                                                         d.txtPort.Text = "80a"
+                                                         d.OK_Button.PerformClick()
                                                          d.txtPort.Text = "70000"
                                                          d.OK_Button.PerformClick()
                                                          d.txtPort.Text = "8080"
@@ -131,8 +133,9 @@ Public Class MainWindowTests
                                                          d.OK_Button.PerformClick()
                                                      End Sub)
                    UI.Click("OK")
+                   UI.Click("OK")
                    main.ToolStripMenuItem5.PerformClick()
-                   Assert.Contains(UI.Seen, Function(s) s.EndsWith("Please enter a port number from 1 to 65535"))
+                   Assert.Equal(2, UI.Seen.Where(Function(s) s.EndsWith("Please enter a port number from 1 to 65535")).Count())
                    UI.Restart()
                    Dim shown() As Object = Nothing
                    UI.Handle(Of CyreVio.DialogSetup)(Sub(d)
