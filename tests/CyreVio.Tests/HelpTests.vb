@@ -6,8 +6,11 @@ Public Class HelpTests
         Dim helpFile As String = IO.Path.Combine(programFolder, "HelpFiles", "CCMQSHelp.chm")
         Dim content As String = Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(helpFile))
         Assert.StartsWith("ITSF", content)
-        Assert.Contains("/player_search_utility.htm", content)
-        Assert.Contains("/configuration_utility.htm", content)
+        ' The file's directory gives each name's length before it: the topics the code asks for,
+        ' and the .html pages that xchm renders and the contents and links open.
+        For Each page As String In {"/player_search_utility.htm", "/configuration_utility.htm", "/player_search_utility.html", "/configuration_utility.html"}
+            Assert.Contains(ChrW(page.Length) & page, content)
+        Next
     End Sub
 
     <Fact>
