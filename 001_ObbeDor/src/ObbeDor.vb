@@ -191,12 +191,17 @@ Public Class DiskDriveInfo
             info.Type = m("InterfaceType").ToString()
             hdCollection.Add(info)
         Next m
+        queryCollection.Dispose()
+        searcher.Dispose()
 
         searcher = New ManagementObjectSearcher( _
        "SELECT * FROM Win32_PhysicalMedia")
         Dim indx As Integer = 0
-        ' Media are paired with drives by position only; an extra media row runs past the list.
-        For Each m In searcher.Get()
+        queryCollection = searcher.Get()
+        ' Media are paired with drives by position only; media rows past the last drive are left
+        ' out.
+        For Each m In queryCollection
+            If indx >= hdCollection.Count Then Exit For
             info = CType(hdCollection(indx), DiskDriveInfo)
             If m("SerialNumber") Is Nothing Then
                 ' Stored as "None" so paired drives never keep a Nothing serial.
@@ -207,6 +212,8 @@ Public Class DiskDriveInfo
             indx += 1
 
         Next m
+        queryCollection.Dispose()
+        searcher.Dispose()
 
         For Each hd As DiskDriveInfo In hdCollection
             If hd.Type = "IDE" Then
