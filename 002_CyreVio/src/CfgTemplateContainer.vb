@@ -41,8 +41,8 @@ Public Class CfgTemplateContainer
     End Sub
     Public Function GetTemplateList() As String()
         Dim r As DataRow
-        ' Holds at most 1001 titles.
-        Dim clist(1000) As String
+        ' One slot more than the rows, so an empty table still gives a valid array below.
+        Dim clist(dt.Rows.Count) As String
         Dim i As Integer
         For i = 0 To dt.Rows.Count - 1
             r = dt.Rows(i)

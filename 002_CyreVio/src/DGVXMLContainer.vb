@@ -101,8 +101,8 @@ Public Class DGVXMLContainer
                 f += 1
             End If
         Next
-        ' Keeps f+1 slots: 4 columns with one image gives f=3 and a trailing Nothing.
-        ReDim Preserve rowData(f)
+        ' Keeps the f filled slots: 4 columns with one image gives f=3, one value per table column.
+        ReDim Preserve rowData(f - 1)
         Return rowData
     End Function
 End Class

@@ -39,7 +39,7 @@ Public Class DialogConfigure
                 For i As Integer = 0 To clbPlayers.Items.Count - 1
                     player = CType(clbPlayers.Items(i), PlayerObj)
                     If player.IPAddress = m_SelectedPlayerIP Then
-                        clbPlayers.SelectedItem = player.PlayerName
+                        clbPlayers.SelectedItem = player
                         clbPlayers.SetItemChecked(i, True)
                         gotItem = True
                         ' The list is sorted, so i is the display position. Shown uses it to

@@ -74,7 +74,12 @@ Public Class DialogPlayListEditor
     End Sub
 
     Private Sub lstFiles_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstFiles.DragEnter
-        e.Effect = Windows.Forms.DragDropEffects.Copy
+        ' Only dropped files are taken; DragDrop reads nothing else.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = Windows.Forms.DragDropEffects.Copy
+        Else
+            e.Effect = Windows.Forms.DragDropEffects.None
+        End If
     End Sub
 
     Private Sub lstFiles_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstFiles.DragOver
@@ -183,9 +188,9 @@ Public Class DialogPlayListEditor
         Dim plo As New PlayListObj
         Dim index As Integer
 
-        ' CInt throws if the combo text is not a number; Save checks this through ValidatePL
-        ' first.
-        plo.ImageDuration = CInt(cboxImageDuration.Text)
+        ' Val gives 0 for text that is not a number, so Cancel, Save to file and the CF card
+        ' button never throw here; Save Changes checks the value through ValidatePL first.
+        plo.ImageDuration = Val(cboxImageDuration.Text)
 
         For index = 0 To lstFiles.Items.Count - 1
             plo.PlayList.Add(lstFiles.Items(index).FullPath)

@@ -25,7 +25,8 @@ Public Class DialogSelectPlayer
     End Sub
 
     Private Sub DialogSelectPlayer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        m_SelectedPlayerIP = New String("")
+        ' A preset address is kept; only a dialog with none starts from an empty one.
+        If m_SelectedPlayerIP Is Nothing Then m_SelectedPlayerIP = New String("")
 
         FillPlayerList()
     End Sub
@@ -46,7 +47,7 @@ Public Class DialogSelectPlayer
         If (m_SelectedPlayerIP.Length) Then
             For Each player In clbPlayers.Items
                 If (player.IPAddress = m_SelectedPlayerIP) Then
-                    clbPlayers.SelectedItem = player.PlayerName
+                    clbPlayers.SelectedItem = player
                     Exit For
                 End If
             Next

@@ -30,9 +30,9 @@ Public Class DialogWriteCF
     Dim f As New FolderBrowserDialog
 
     f.ShowNewFolderButton = True
-    f.ShowDialog()
-    ' tbFolder is bound to the PLCopyPath setting, so this also updates that setting.
-    Me.tbFolder.Text = f.SelectedPath
+    ' tbFolder is bound to the PLCopyPath setting, so a chosen folder also updates that setting;
+    ' a cancelled browse leaves both as they were.
+    If f.ShowDialog() = DialogResult.OK Then Me.tbFolder.Text = f.SelectedPath
 
   End Sub
 

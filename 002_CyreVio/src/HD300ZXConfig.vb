@@ -90,7 +90,7 @@ Public Class HD300ZXConfig
         cfgList.Add(New ConfigItem("MISC1", "Time Zone", "UTC-5"))
         cfgList.Add(New ConfigItem("MISC1", "NTP Server", "Off"))
         cfgList.Add(New ConfigItem("MISC1", "Play List", "Off"))
-        cfgList.Add(New ConfigItem("MISC1", "Play List Path", "Off"))
+        cfgList.Add(New ConfigItem("MISC1", "Play List Path", "HDD"))
         cfgList.Add(New ConfigItem("MISC1", "Download List", "Off"))
         cfgList.Add(New ConfigItem("MISC1", "Download Path", ""))
         cfgList.Add(New ConfigItem("MISC1", "Download Time", "Every 5 Minutes"))
@@ -511,7 +511,7 @@ Public Class HD300ZXConfig
         End Function 'GetStandardValuesExclusive
     End Class
 
-    <DefaultValue("HDD"), Description("Download List"), DisplayName("Download List"), Category("MISC1"), TypeConverter(GetType(DownloadListConverter))> Property Download_List() As String
+    <DefaultValue("Off"), Description("Download List"), DisplayName("Download List"), Category("MISC1"), TypeConverter(GetType(DownloadListConverter))> Property Download_List() As String
         Get
             Return GetVal("Download List")
         End Get

@@ -122,7 +122,9 @@ Public Class IPSearch
         Dim IPBase As String
         Dim dotindex As Integer
 
-        bCancel = 0 : mIPMacList.Clear()
+        ' A search on the same instance starts from an empty queue, result list and thread list,
+        ' so a cancelled search leaves no addresses behind and no worker is started twice.
+        bCancel = 0 : mIPMacList.Clear() : ClearIPQueue() : tlist.Clear()
 
         ' The first character of the pattern is dropped.
         QualifyingMac = QualifyingMac.Substring(1)

@@ -406,8 +406,9 @@ Public Class Main
         HD300ZXBGLoader.Close()
 
         ' When the window is maximized or minimized, RestoreBounds holds the normal size and
-        ' position. Saving those values means the next start opens at the normal window size.
-        My.Settings.MyState = Me.WindowState
+        ' position. Saving those values means the next start opens at the normal window size; a
+        ' minimized window is saved as normal, so the next start does not open minimized.
+        My.Settings.MyState = If(WindowState = FormWindowState.Minimized, FormWindowState.Normal, WindowState)
 
         'save settings here
 
@@ -541,12 +542,16 @@ Public Class Main
             pobj = TreeView1.SelectedNode.Tag
         End If
 
+        StopIdleStatusMonitor()
+
         DialogEditPlayer.SetPlayer(pobj.IPAddress)
         DialogEditPlayer.ShowDialog()
 
         My.Settings.ipData = Utilities.ConvertDataSetToXML(DataSet1)
 
         SelectTreeNode(pobj.IPAddress)
+
+        StartIdleStatusMonitor()
 
     End Sub
 
@@ -717,11 +722,15 @@ Public Class Main
         DialogEditPlayer.txtPlayerName.Text = playerObj.PlayerName
         DialogEditPlayer.txtIPAddress.Text = playerObj.IPAddress
 
+        StopIdleStatusMonitor()
+
         DialogEditPlayer.ShowDialog()
 
         My.Settings.ipData = Utilities.ConvertDataSetToXML(DataSet1)
 
         SelectTreeNode(playerObj.IPAddress)
+
+        StartIdleStatusMonitor()
 
     End Sub
 
@@ -742,10 +751,14 @@ Public Class Main
 
         If dr = Windows.Forms.DialogResult.Yes Then
 
+            StopIdleStatusMonitor()
+
             PDataObj.DeletePlayer(playerObj.IPAddress)
             DeleteFromTreeView(playerObj)
 
             My.Settings.ipData = Utilities.ConvertDataSetToXML(DataSet1)
+
+            StartIdleStatusMonitor()
 
         End If
 
@@ -830,11 +843,13 @@ Public Class Main
         Dim dr As New DialogResult
         dr = MsgBox.Show(Me, "Are you sure you want to delete all players?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
         If dr = Windows.Forms.DialogResult.Yes Then
+            StopIdleStatusMonitor()
             Dim pobjs As PlayerDataObj = PlayerDataObj.Instance()
             pobjs.DeleteAllPlayers()
             PopulateTreeView()
 
             My.Settings.ipData = Utilities.ConvertDataSetToXML(DataSet1)
+            StartIdleStatusMonitor()
         End If
     End Sub
 

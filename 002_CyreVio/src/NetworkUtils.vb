@@ -495,158 +495,170 @@ Failed:
             ' Instantiate the socket
             rawSocket = New Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.Icmp)
 
-            ' Make the socket synchronous with a read timeout of 5 seconds
-            rawSocket.ReceiveTimeout = 5000
+            ' Every path out, an error or an exception included, closes the socket; an exception,
+            ' such as a host name that does not resolve, gives -1 like any other error.
+            Try
 
-            ' Figure out about the host
-            Dim rHost As IPHostEntry
+                ' Make the socket synchronous with a read timeout of 5 seconds
+                rawSocket.ReceiveTimeout = 5000
 
-            rHost = Dns.GetHostByName(host)
+                ' Figure out about the host
+                Dim rHost As IPHostEntry
 
-            ' If GetHostByName succeeded then rHost won't be Nothing
-            If rHost Is Nothing Then
+                rHost = Dns.GetHostByName(host)
+
+                ' GetHostByName throws for a name it cannot resolve; the Catch below gives -1
+                If rHost Is Nothing Then
+                    Return SOCKET_ERROR
+                End If
+
+                ' Destination
+                dest = New IPEndPoint(rHost.AddressList(0), 0)
+                remoteEndPoint = dest
+
+                ' Source
+                local = Dns.GetHostByName(Dns.GetHostName())
+                from = New IPEndPoint(local.AddressList(0), 0)
+                localEndPoint = from
+
+                PacketSize = 0
+                ' The loop runs exactly once, so one echo is sent per call.
+                For repeatnum As Integer = 0 To 0
+
+                    ' Create the Icmp packet
+                    packet.Type = ICMP_ECHO
+                    packet.SubCode = 0
+                    ' The checksum field must be zero during the first serialization, because the
+                    ' checksum is summed over the packet with that field empty.
+                    packet.CheckSum = UInt16.Parse("0")
+                    packet.Identifier = UInt16.Parse("45")
+                    packet.SequenceNumber = UInt16.Parse("0")
+
+                    Dim dataSize As Integer = 32
+                    packet.Data = New Byte(dataSize - 1) {}
+
+                    ' Initialize the packet.
+                    For i As Integer = 0 To dataSize - 1
+                        packet.Data(i) = CByte(AscW("#"))
+                    Next
+
+                    ' Get the actual size of the packet. PacketSize will include the
+                    ' size of the ICMP header.
+                    PacketSize = dataSize + 8
+
+                    ' The size of the packet must be an even number.
+                    If (PacketSize Mod 2) = 1 Then
+                        PacketSize = PacketSize + 1
+                    End If
+
+                    ' Create an stream to store the packet.
+                    Dim packetStream As Byte() = New Byte(PacketSize - 1) {}
+                    Dim ipLength As Integer = 0
+
+                    ' Serialize packet to the byte stream.
+                    ipLength = Serialize(packet, packetStream, PacketSize, dataSize)
+
+                    ' Check for errors.
+                    If ipLength = SOCKET_ERROR Then
+                        Return SOCKET_ERROR
+                    End If
+
+                    ' Get the bytes from the byte stream 
+                    ' and copy them into an array of UInt16.
+                    Dim DoubleBytes As Double = Convert.ToDouble(ipLength)
+                    ' PacketSize is always even, so this division is exact. The default 32 data bytes
+                    ' plus the 8-byte header give 40 bytes, which is 20 words.
+                    Dim DoubleResults As Double = Math.Ceiling(DoubleBytes / 2.0)
+                    Dim words As Integer = Convert.ToInt32(DoubleResults)
+                    Dim wordArray As UInt16() = New UInt16(words - 1) {}
+                    Dim pos As Integer = 0
+                    For i As Integer = 0 To words - 1
+                        wordArray(i) = BitConverter.ToUInt16(packetStream, pos)
+                        pos += 2
+                    Next
+
+                    ' wordArray is a "short", 16-bit representation of our packet.
+                    ' Calculate a checksum for the message. The checksum is calculated
+                    ' without the checksum field, so we have to serialize again
+                    ' without the check sum but with the correct data size.
+                    Dim cksum As UInt16 = checksum(wordArray, words)
+                    packet.CheckSum = cksum
+
+                    ' The CheckSum in the packet fills in
+                    ' the empty field in the ICMP header.
+                    Dim sendPacket As Byte() = New Byte(PacketSize - 1) {}
+                    ipLength = Serialize(packet, sendPacket, PacketSize, dataSize)
+
+                    ' SOCKET_ERROR will still equal SOCKET_ERROR
+                    If ipLength = SOCKET_ERROR Then
+                        Return SOCKET_ERROR
+                    End If
+
+                    ' Record tick count
+                    time_sent = Environment.TickCount()
+
+
+                    ' Send the ICMP packet using the socket(blocks)
+                    If nReceived = rawSocket.SendTo(sendPacket, PacketSize, SocketFlags.None, remoteEndPoint) = SOCKET_ERROR Then
+                        Console.WriteLine("Error calling sendto")
+                        Return SOCKET_ERROR
+                    End If
+
+                    Dim receiveBuffer As Byte() = New Byte(255) {}       ' alocating as much as we can for now
+                    ' Receive data using the socket(blocks)
+
+                    nReceived = 0
+
+                    Console.WriteLine("Waiting FOR DATA")
+
+                    Dim flgs As SocketFlags = SocketFlags.None
+                    ' Receive data using the socket(blocks)
+                    Try
+                        ' A raw ICMP socket hands back the reply with its IP header in front, which is
+                        ' why IPHeader parses it. localEndPoint is overwritten with the sender's
+                        ' address. A receive that runs past ReceiveTimeout throws, and the Catch below
+                        ' turns that into -1.
+                        ' Other ICMP traffic, our own echo request on loopback included, is
+                        ' passed over until an echo reply (type 0) with our identifier comes.
+                        Do
+                            nReceived = rawSocket.ReceiveFrom(receiveBuffer, 256, SocketFlags.None, localEndPoint)
+                        Loop Until receiveBuffer((receiveBuffer(0) And &HF) * 4) = 0 AndAlso _
+                            BitConverter.ToUInt16(receiveBuffer, (receiveBuffer(0) And &HF) * 4 + 4) = packet.Identifier
+
+
+                        'Store the entire ICMP payload(including header information) in the local variable LastIPH(inherited from the class IPHeader )
+                        Dim h As New IPHeader(receiveBuffer, nReceived)
+                        ' PingResults keeps the last parsed reply. Before any ping it is a header of
+                        ' zeros.
+                        LastIPH = h
+                        Console.WriteLine("DEST" + h.DestinationAddress.ToString())
+                        Console.WriteLine("SOURCE" + h.SourceAddress.ToString())
+                    Catch ex As Exception
+                        Console.WriteLine("Exception caught:" + ex.Message)
+                        Return SOCKET_ERROR
+                    End Try
+
+                    ' Record the microsecond count and calculate
+                    ' the round trip time with respect to the tick count
+                    ' when the message was sent. Note that the nReceived
+                    ' variable is a flag to indicate the data was received.
+                    ' If negative, it is a SOCKET_ERROR
+                    If nReceived = SOCKET_ERROR Then
+                        rtt = SOCKET_ERROR
+                    Else
+                        ' The round-trip time is in milliseconds of Environment.TickCount, measured
+                        ' from just before SendTo.
+                        rtt = Environment.TickCount() - time_sent
+                    End If
+
+                Next repeatnum
+
+            Catch ex As Exception
+                Console.WriteLine("Ping failed: " + ex.Message)
                 Return SOCKET_ERROR
-            End If
-
-            ' Destination
-            dest = New IPEndPoint(rHost.AddressList(0), 0)
-            remoteEndPoint = dest
-
-            ' Source
-            local = Dns.GetHostByName(Dns.GetHostName())
-            from = New IPEndPoint(local.AddressList(0), 0)
-            localEndPoint = from
-
-            PacketSize = 0
-            ' The loop runs exactly once, so one echo is sent per call.
-            For repeatnum As Integer = 0 To 0
-
-                ' Create the Icmp packet
-                packet.Type = ICMP_ECHO
-                packet.SubCode = 0
-                ' The checksum field must be zero during the first serialization, because the
-                ' checksum is summed over the packet with that field empty.
-                packet.CheckSum = UInt16.Parse("0")
-                packet.Identifier = UInt16.Parse("45")
-                packet.SequenceNumber = UInt16.Parse("0")
-
-                Dim dataSize As Integer = 32
-                packet.Data = New Byte(dataSize - 1) {}
-
-                ' Initialize the packet.
-                For i As Integer = 0 To dataSize - 1
-                    packet.Data(i) = CByte(AscW("#"))
-                Next
-
-                ' Get the actual size of the packet. PacketSize will include the
-                ' size of the ICMP header.
-                PacketSize = dataSize + 8
-
-                ' The size of the packet must be an even number.
-                If (PacketSize Mod 2) = 1 Then
-                    PacketSize = PacketSize + 1
-                End If
-
-                ' Create an stream to store the packet.
-                Dim packetStream As Byte() = New Byte(PacketSize - 1) {}
-                Dim ipLength As Integer = 0
-
-                ' Serialize packet to the byte stream.
-                ipLength = Serialize(packet, packetStream, PacketSize, dataSize)
-
-                ' Check for errors.
-                If ipLength = SOCKET_ERROR Then
-                    Return SOCKET_ERROR
-                End If
-
-                ' Get the bytes from the byte stream 
-                ' and copy them into an array of UInt16.
-                Dim DoubleBytes As Double = Convert.ToDouble(ipLength)
-                ' PacketSize is always even, so this division is exact. The default 32 data bytes
-                ' plus the 8-byte header give 40 bytes, which is 20 words.
-                Dim DoubleResults As Double = Math.Ceiling(DoubleBytes / 2.0)
-                Dim words As Integer = Convert.ToInt32(DoubleResults)
-                Dim wordArray As UInt16() = New UInt16(words - 1) {}
-                Dim pos As Integer = 0
-                For i As Integer = 0 To words - 1
-                    wordArray(i) = BitConverter.ToUInt16(packetStream, pos)
-                    pos += 2
-                Next
-
-                ' wordArray is a "short", 16-bit representation of our packet.
-                ' Calculate a checksum for the message. The checksum is calculated
-                ' without the checksum field, so we have to serialize again
-                ' without the check sum but with the correct data size.
-                Dim cksum As UInt16 = checksum(wordArray, words)
-                packet.CheckSum = cksum
-
-                ' The CheckSum in the packet fills in
-                ' the empty field in the ICMP header.
-                Dim sendPacket As Byte() = New Byte(PacketSize - 1) {}
-                ipLength = Serialize(packet, sendPacket, PacketSize, dataSize)
-
-                ' SOCKET_ERROR will still equal SOCKET_ERROR
-                If ipLength = SOCKET_ERROR Then
-                    Return SOCKET_ERROR
-                End If
-
-                ' Record tick count
-                time_sent = Environment.TickCount()
-
-
-                ' Send the ICMP packet using the socket(blocks)
-                If nReceived = rawSocket.SendTo(sendPacket, PacketSize, SocketFlags.None, remoteEndPoint) = SOCKET_ERROR Then
-                    Console.WriteLine("Error calling sendto")
-                    Return SOCKET_ERROR
-                End If
-
-                Dim receiveBuffer As Byte() = New Byte(255) {}       ' alocating as much as we can for now
-                ' Receive data using the socket(blocks)
-
-                nReceived = 0
-
-                Console.WriteLine("Waiting FOR DATA")
-
-                Dim flgs As SocketFlags = SocketFlags.None
-                ' Receive data using the socket(blocks)
-                Try
-                    ' A raw ICMP socket hands back the reply with its IP header in front, which is
-                    ' why IPHeader parses it. localEndPoint is overwritten with the sender's
-                    ' address. A receive that runs past ReceiveTimeout throws, and the Catch below
-                    ' turns that into -1.
-                    nReceived = rawSocket.ReceiveFrom(receiveBuffer, 256, SocketFlags.None, localEndPoint)
-
-
-                    'Store the entire ICMP payload(including header information) in the local variable LastIPH(inherited from the class IPHeader )
-                    Dim h As New IPHeader(receiveBuffer, nReceived)
-                    ' PingResults keeps the last parsed reply. Before any ping it is a header of
-                    ' zeros.
-                    LastIPH = h
-                    Console.WriteLine("DEST" + h.DestinationAddress.ToString())
-                    Console.WriteLine("SOURCE" + h.SourceAddress.ToString())
-                Catch ex As Exception
-                    Console.WriteLine("Exception caught:" + ex.Message)
-                    Return SOCKET_ERROR
-                End Try
-
-                ' Record the microsecond count and calculate
-                ' the round trip time with respect to the tick count
-                ' when the message was sent. Note that the nReceived
-                ' variable is a flag to indicate the data was received.
-                ' If negative, it is a SOCKET_ERROR
-                If nReceived = SOCKET_ERROR Then
-                    rtt = SOCKET_ERROR
-                Else
-                    ' The round-trip time is in milliseconds of Environment.TickCount, measured
-                    ' from just before SendTo.
-                    rtt = Environment.TickCount() - time_sent
-                End If
-
-            Next repeatnum
-
-
-
-            rawSocket.Close()
+            Finally
+                rawSocket.Close()
+            End Try
             results = rtt
             Return results
 

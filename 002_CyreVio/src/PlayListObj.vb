@@ -136,12 +136,12 @@ Public Class PlayListObj
     End Property
 
     ''' <summary>
-    ''' The copy shares the same List(Of String), so adding or removing items in one shows in the
+    ''' The copy gets a list of its own, so adding or removing items in one does not show in the
     ''' other.
     ''' </summary>
     Public Function Clone() As PlayListObj
         'returns a copy of this object 
-        Dim plr As New PlayListObj(PlayListName, PlayList, TemplateURL, VideoLeft, VideoTop, VideoWidth, VideoHeight, TemplateEnabled)
+        Dim plr As New PlayListObj(PlayListName, New List(Of String)(PlayList), TemplateURL, VideoLeft, VideoTop, VideoWidth, VideoHeight, TemplateEnabled)
         plr.ImageDuration = ImageDuration
         Return plr
     End Function
@@ -172,13 +172,14 @@ Public Class PlayListObj
     End Function
     ''' <summary>
     ''' Two playlists are equal when their items match in order and the name, template URL, video
-    ''' box, template flag and image duration all match. Passing an object that is not a PlayListObj
-    ''' makes the CType cast throw.
+    ''' box, template flag and image duration all match. Nothing, or an object that is not a
+    ''' PlayListObj, is not equal.
     ''' </summary>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
         Dim otherp_l As PlayListObj
-        otherp_l = CType(obj, PlayListObj)
+        otherp_l = TryCast(obj, PlayListObj)
+        If otherp_l Is Nothing Then Return False
 
         'check Playlist
         If otherp_l.PlayList.Count = Me.PlayList.Count Then

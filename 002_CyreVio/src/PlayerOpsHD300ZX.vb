@@ -74,7 +74,7 @@ Public Class PlayerOpsHD300ZX
 
 
         'launch the operation
-        Loader.PerformAction("DOWNLOAD", dd)
+        b = Loader.PerformAction("DOWNLOAD", dd)
 
         'show the dialog
         DStatus.ShowDialog()

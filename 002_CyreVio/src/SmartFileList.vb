@@ -172,8 +172,7 @@ Public Class SmartFileList
             Else
                 If Not IgnorePath AndAlso seen(item.Name).FullName <> item.FullName Then
                     keepList.Add(item)
-                End If
-                If Not IgnoreSize AndAlso seen(item.Name).Size <> item.Size Then
+                ElseIf Not IgnoreSize AndAlso seen(item.Name).Size <> item.Size Then
                     keepList.Add(item)
                 End If
             End If

@@ -137,13 +137,16 @@ Public Class TFTPCommander
 
     ''' <summary>
     ''' Elapsed runs on a thread pool thread. Only outgoing transfers are resent; reception relies
-    ''' on the server resending.
+    ''' on the server resending. It takes the same lock as ReceiveMessage, so the two never build
+    ''' packets on the parser at once.
     ''' </summary>
     Private Sub tmrResend_Timer(other As Object, e As Timers.ElapsedEventArgs)
-        If bSending Then
-            Console.WriteLine("RESEND")
-            SendFile(objTFTP.CurrentBlock)
-        End If
+        SyncLock Me
+            If bSending Then
+                Console.WriteLine("RESEND")
+                SendFile(objTFTP.CurrentBlock)
+            End If
+        End SyncLock
 
     End Sub
     ''' <summary>
@@ -382,112 +385,116 @@ Public Class TFTPCommander
         ' process the received data
         Dim bData() As Byte
         bData = rdata
-        ' An empty receive ends either direction and completes the command as a failure.
-        If rdata.Length = 0 Then
-            ' noting received
-            tmrResend.Enabled = False
-            bSending = False
-            bRecv = False
-            UpdateStatus("Got 0 bytes", SL_DEBUG)
-            If Not udp.LastError = Nothing Then
-                UpdateStatus(udp.LastError, SL_DEBUG)
+        SyncLock Me
+            ' An empty receive ends either direction and completes the command as a failure.
+            If rdata.Length = 0 Then
+                ' noting received
+                tmrResend.Enabled = False
+                bSending = False
+                bRecv = False
+                UpdateStatus("Got 0 bytes", SL_DEBUG)
+                If Not udp.LastError = Nothing Then
+                    UpdateStatus(udp.LastError, SL_DEBUG)
+                End If
+                UpdateStatus("Error", SL_NORMAL)
+                FireCompleteEvent(False, "Communication Error")
+                Exit Sub
             End If
-            UpdateStatus("Error", SL_NORMAL)
-            FireCompleteEvent(False, "Communication Error")
-            Exit Sub
-        End If
-        ' Nothing equals 0 for an Integer, so this accepts any port until one is latched.
-        If Port = LastRemotePort Or LastRemotePort = Nothing Then
-            Dim msgMessage As TFTPMessage
+            ' Nothing equals 0 for an Integer, so this accepts any port until one is latched.
+            If Port = LastRemotePort Or LastRemotePort = Nothing Then
+                Dim msgMessage As TFTPMessage
 
-            msgMessage = objTFTP.ParseResponse(bData)
+                msgMessage = objTFTP.ParseResponse(bData)
 
-            Select Case msgMessage.mType
-                Case TFTPParser.TFTPResponse.Ack
-                    tmrResend.Enabled = False
-                    UpdateStatus("ACK Received: " & msgMessage.mNumber, SL_DEBUG)
-                    ' ACK 0 answers the write request, so the first data block goes out here.
-                    If msgMessage.mNumber = 0 Then
-                        UpdateStatus("Sending File " & objTFTP.SourceFileName, SL_MINIMUM)
-                        LastRemotePort = Port
-                        bSending = True
-                        SendFile()
-                        tmrResend.Enabled = True
-                    ElseIf msgMessage.mNumber = objTFTP.TotalBlocks Then
-                        UpdateStatus("Successfuly Sent " & objTFTP.SourceFileName, SL_NORMAL)
-                        bSending = False
+                Select Case msgMessage.mType
+                    Case TFTPParser.TFTPResponse.Ack
                         tmrResend.Enabled = False
-                        FireCompleteEvent(True, "Successfuly Sent " & objTFTP.SourceFileName)
-                    Else
-                        SendFile()
-                        tmrResend.Enabled = True
-                    End If
-                Case TFTPParser.TFTPResponse.Data
-                    UpdateStatus("DATA Received: " & msgMessage.mNumber, SL_DEBUG)
-                    ' DATA 1 starts a reception and resets the expected block counter.
-                    If msgMessage.mNumber = 1 Then
-                        UpdateStatus("Receiving File " & objTFTP.DestFileName, SL_MINIMUM)
-                        LastRemotePort = Port
-                        bRecv = True
-                        lngLastBlock = 0
-                    End If
-                    If bRecv AndAlso msgMessage.mNumber = lngLastBlock + 1 Then
-                        lngLastBlock = msgMessage.mNumber
-                        ' The saves below drop the last byte of mBinaryData, so UBound is the
-                        ' count of bytes kept. Fewer than 512 marks the final block: a 1300 byte
-                        ' file ends with block 3 of 276 bytes, and a 1024 byte file with an empty
-                        ' block 3.
-                        If UBound(msgMessage.mBinaryData) < 512 Then
-                            UpdateStatus("Received File " & objTFTP.SourceFileName, SL_NORMAL)
+                        UpdateStatus("ACK Received: " & msgMessage.mNumber, SL_DEBUG)
+                        ' ACK 0 answers the write request, so the first data block goes out here.
+                        If msgMessage.mNumber = 0 Then
+                            UpdateStatus("Sending File " & objTFTP.SourceFileName, SL_MINIMUM)
+                            LastRemotePort = Port
+                            bSending = True
+                            SendFile()
+                            tmrResend.Enabled = True
+                        ElseIf msgMessage.mNumber = objTFTP.TotalBlocks Then
+                            UpdateStatus("Successfuly Sent " & objTFTP.SourceFileName, SL_NORMAL)
+                            bSending = False
+                            tmrResend.Enabled = False
+                            FireCompleteEvent(True, "Successfuly Sent " & objTFTP.SourceFileName)
+                        Else
+                            SendFile()
+                            tmrResend.Enabled = True
+                        End If
+                    Case TFTPParser.TFTPResponse.Data
+                        UpdateStatus("DATA Received: " & msgMessage.mNumber, SL_DEBUG)
+                        ' DATA 1 starts a reception and resets the expected block counter, but only
+                        ' before a port is latched: a repeated block 1 is acknowledged below instead.
+                        If msgMessage.mNumber = 1 AndAlso LastRemotePort = 0 Then
+                            UpdateStatus("Receiving File " & objTFTP.DestFileName, SL_MINIMUM)
+                            LastRemotePort = Port
+                            bRecv = True
+                            lngLastBlock = 0
+                        End If
+                        If bRecv AndAlso msgMessage.mNumber = lngLastBlock + 1 Then
+                            lngLastBlock = msgMessage.mNumber
+                            ' Fewer than 512 bytes mark the final block: a 1300 byte file ends with
+                            ' block 3 of 276 bytes, and a 1024 byte file with an empty block 3.
+                            If msgMessage.mBinaryData.Length < 512 Then
+                                UpdateStatus("Received File " & objTFTP.SourceFileName, SL_NORMAL)
+                                bRecv = False
+                            End If
+                            ' Send ack
+                            UpdateStatus("ACK Sent: " & msgMessage.mNumber, SL_DEBUG)
+                            Dim Packet() As Byte
+                            Packet = objTFTP.CreateACKPacket(msgMessage.mNumber)
+                            ' The ACK goes out before the block is written, but Complete is only fired
+                            ' after the save so the data is in place when the command finishes.
+                            udp.SendData(Packet, Packet.Length, mvarServerIP, Port)
+                            ' save data; a block that cannot be written ends the transfer as failed
+                            If Not SaveFile(msgMessage) Then
+                                bRecv = False
+                                FireCompleteEvent(False, "Unable to write " & objTFTP.DestFileName)
+                            ElseIf bRecv = False Then
+                                ' completed
+                                FireCompleteEvent(True, "Successfuly Received " & objTFTP.DestFileName)
+                            End If
+                        ElseIf bRecv AndAlso msgMessage.mNumber = lngLastBlock Then
+                            ' repeated block, acknowledge again without saving
+                            UpdateStatus("ACK Sent: " & msgMessage.mNumber, SL_DEBUG)
+                            Dim Packet() As Byte
+                            Packet = objTFTP.CreateACKPacket(msgMessage.mNumber)
+                            udp.SendData(Packet, Packet.Length, mvarServerIP, Port)
+                        Else
+                            UpdateStatus("Bad Block Disgarded", SL_DEBUG)
+                        End If
+                    Case TFTPParser.TFTPResponse.tftpError
+                        ' A server error ends whichever transfer is running and reports the server's
+                        ' code and text.
+                        If bRecv = True Or bSending = True Then
                             bRecv = False
+                            bSending = False
+                            tmrResend.Enabled = False
                         End If
-                        ' Send ack
-                        UpdateStatus("ACK Sent: " & msgMessage.mNumber, SL_DEBUG)
-                        Dim Packet() As Byte
-                        Packet = objTFTP.CreateACKPacket(msgMessage.mNumber)
-                        ' The ACK goes out before the block is written, but Complete is only fired
-                        ' after the save so the data is in place when the command finishes.
-                        udp.SendData(Packet, Packet.Length, mvarServerIP, Port)
-                        ' save data
-                        SaveFile(msgMessage)
-                        If bRecv = False Then
-                            ' completed
-                            FireCompleteEvent(True, "Successfuly Received " & objTFTP.DestFileName)
-                        End If
-                    ElseIf bRecv AndAlso msgMessage.mNumber = lngLastBlock Then
-                        ' repeated block, acknowledge again without saving
-                        UpdateStatus("ACK Sent: " & msgMessage.mNumber, SL_DEBUG)
-                        Dim Packet() As Byte
-                        Packet = objTFTP.CreateACKPacket(msgMessage.mNumber)
-                        udp.SendData(Packet, Packet.Length, mvarServerIP, Port)
-                    Else
-                        UpdateStatus("Bad Block Disgarded", SL_DEBUG)
-                    End If
-                Case TFTPParser.TFTPResponse.tftpError
-                    ' A server error ends whichever transfer is running and reports the server's
-                    ' code and text.
-                    If bRecv = True Or bSending = True Then
-                        bRecv = False
-                        bSending = False
-                        tmrResend.Enabled = False
-                    End If
-                    UpdateStatus("Error (" & msgMessage.mNumber & "): " & msgMessage.mData, SL_NORMAL)
-                    UpdateStatus("Transfer Terminated", SL_MINIMUM)
-                    FireCompleteEvent(False, "Transfer Terminated, Error (" & msgMessage.mNumber & "): " & msgMessage.mData)
-            End Select
-            msgMessage = Nothing
-        Else
-            UpdateStatus("Bad TFTP Packet Discarded", SL_DEBUG)
-        End If
+                        UpdateStatus("Error (" & msgMessage.mNumber & "): " & msgMessage.mData, SL_NORMAL)
+                        UpdateStatus("Transfer Terminated", SL_MINIMUM)
+                        FireCompleteEvent(False, "Transfer Terminated, Error (" & msgMessage.mNumber & "): " & msgMessage.mData)
+                End Select
+                msgMessage = Nothing
+            Else
+                UpdateStatus("Bad TFTP Packet Discarded", SL_DEBUG)
+            End If
+        End SyncLock
 
     End Sub
 
     ''' <summary>
     ''' A block of 0 (the default) asks for the next packet; a positive block, as passed by the
-    ''' resend timer, rebuilds that block. Nothing is sent once CurrentBlock reaches TotalBlocks.
+    ''' resend timer, rebuilds that block, the last one included. A next packet is sent only while
+    ''' CurrentBlock is below TotalBlocks.
     ''' </summary>
     Private Function SendFile(Optional ByVal lngBlock As Long = Nothing) As Boolean
-        If objTFTP.CurrentBlock < objTFTP.TotalBlocks Then
+        If lngBlock > 0 OrElse objTFTP.CurrentBlock < objTFTP.TotalBlocks Then
             UpdateStatus("SendFile called totalBlocks = " & objTFTP.TotalBlocks & ",currentBlock = " & objTFTP.CurrentBlock, SL_DEBUG)
             Dim Packet() As Byte
             If lngBlock > 0 Then
@@ -552,19 +559,20 @@ Public Class TFTPCommander
         Dim fi As New System.IO.FileInfo(strReceiveFilePath)
         Dim fLHS As System.IO.FileStream
         fLHS = fi.OpenWrite
-        UpdateStatus("Writing file block= " & lngFilePos & " message length = " & bufReceivedData.Length - 1, SL_DEBUG)
-        ' A write failure is only reported; the function still returns True and the transfer goes
-        ' on.
+        UpdateStatus("Writing file block= " & lngFilePos & " message length = " & bufReceivedData.Length, SL_DEBUG)
+        ' A write failure is reported and returns False, which ends the transfer as failed.
+        SaveFileToFile = True
         Try
             fLHS.Seek(lngFilePos, System.IO.SeekOrigin.Begin)
-            fLHS.Write(bufReceivedData, 0, bufReceivedData.Length - 1)
+            fLHS.Write(bufReceivedData, 0, bufReceivedData.Length)
         Catch ex As Exception
             UpdateStatus("Write File exception: " & ex.Message, SL_NORMAL)
+            SaveFileToFile = False
         End Try
 
         fLHS.Close()
         msgMessage = Nothing
-        Return True
+        Return SaveFileToFile
     End Function
 
     ''' <summary>
@@ -576,10 +584,8 @@ Public Class TFTPCommander
         ' save in text property
         Dim lngFilePos As Long
         lngFilePos = 512 * (msgMessage.mNumber - 1)
-        UpdateStatus("Saving string block= " & lngFilePos & " message length = " & msgMessage.mBinaryData.Length - 1, SL_DEBUG)
+        UpdateStatus("Saving string block= " & lngFilePos & " message length = " & msgMessage.mBinaryData.Length, SL_DEBUG)
         bufReceivedData = msgMessage.mBinaryData
-        ' this was taking bytes off the end
-        ReDim Preserve bufReceivedData(msgMessage.mBinaryData.Length - 2)
         mvarReceivedString &= System.Text.Encoding.ASCII.GetString(bufReceivedData)
         Return True
     End Function

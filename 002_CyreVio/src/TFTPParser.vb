@@ -162,7 +162,6 @@ Public Class TFTPParser
             mvarCurrentBlock = mvarCurrentBlock + 1
         End If
 
-        lngFileSize = FileLen(mvarSourceFileName)
         ' Block 1 starts at offset 0 and block 3 at offset 1024.
         lngStart = 512 * (mvarCurrentBlock - 1)
         ' The block number goes into the header as 16 bits.
@@ -176,6 +175,7 @@ Public Class TFTPParser
         If fFile.Exists = False Then
 
         Else
+            lngFileSize = FileLen(mvarSourceFileName)
             'read the bytes from the file
             Dim fStream As FileStream = fFile.OpenRead()
             Console.WriteLine("reading file block= " & lngStart)
@@ -264,7 +264,7 @@ Public Class TFTPParser
         Dim bytTemp() As Byte
         Dim strBlockNumber As String
 
-        ReDim bytTemp(4)
+        ReDim bytTemp(3)
 
         strBlockNumber = UIntToBinaryString(lngBlock)
         bytTemp(0) = 0
@@ -349,7 +349,7 @@ Public Class TFTPParser
                 msg.mType = TFTPResponse.Data
                 ' The payload follows the 4-byte header, so a 516-byte reply yields 512 data
                 ' bytes.
-                ReDim bytTemp(UBound(bytResponse) - 3)
+                ReDim bytTemp(UBound(bytResponse) - 4)
                 For i = 4 To UBound(bytResponse)
                     bytTemp(i - 4) = bytResponse(i)
                 Next i
@@ -400,7 +400,7 @@ Public Class TFTPParser
 
     Private Sub CreateBinary()
 
-        ReDim bytBinary(7)
+        ReDim bytBinary(6)
         bytBinary(0) = 0
         bytBinary(1) = 111
         bytBinary(2) = 99
@@ -446,7 +446,8 @@ Public Class TFTPParser
     End Function
 
     ''' <summary>
-    ''' Like ByteToBinaryString but at least 16 characters long: 300 gives 0000000100101100.
+    ''' Like ByteToBinaryString but 16 characters long: 300 gives 0000000100101100. A value past
+    ''' 65535 keeps its low 16 bits, as TFTP block numbers wrap.
     ''' </summary>
     Private Function UIntToBinaryString(ByVal lngValue As Long) As String
 
@@ -475,7 +476,7 @@ Public Class TFTPParser
 
         End If
 
-        Return strTemp
+        Return Right(strTemp, 16)
 
     End Function
 

@@ -41,6 +41,8 @@ Public Class UDPSession
         If timeout <> 0 Then
             UdpTimer.Interval = timeout
             bUseTimer = True
+            ' Removed first, so a session started again still times out once per wait.
+            RemoveHandler UdpTimer.Elapsed, AddressOf UdpTimeout
             AddHandler UdpTimer.Elapsed, New ElapsedEventHandler(AddressOf UdpTimeout)
         Else
             bUseTimer = False
@@ -69,14 +71,16 @@ Public Class UDPSession
     End Sub
 
     ''' <summary>
-    ''' Each send restarts the reply timeout, and a received message stops it.
+    ''' Each send restarts the reply timeout, and a received message stops it. The timeout starts
+    ''' before the send, so a reply that comes back at once still stops it.
     ''' </summary>
     Public Sub SendData(ByVal data() As Byte, ByVal length As Integer, ByVal IP As String, ByVal Port As Integer)
 
         Try
-            myUdpClient.Send(data, length, IP, Port)
             StartReceiveTimout()
+            myUdpClient.Send(data, length, IP, Port)
         Catch ex As Exception
+            StopReceiveTimout()
             If Not Receiver Is Nothing Then
                 Dim b(-1) As Byte
                 ' A send failure reports an empty array with no address and port 0.

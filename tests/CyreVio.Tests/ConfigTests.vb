@@ -11,6 +11,7 @@ Public Class ConfigTests
         Assert.Equal("/share/signs", copy.PC1_Dir)
         Assert.Equal(original.ExportString(vbLf), copy.ExportString(vbLf))
         Assert.False(New CyreVio.HD300ZXConfig().ImportString("just some notes" & vbLf & "no settings here"))
+        Assert.Contains("[Play List Path]=HDD", New CyreVio.HD300ZXConfig().ExportString(vbLf))
     End Sub
 
 End Class

@@ -18,6 +18,14 @@ Public Class PlayListTests
         handler.Invoke(ed, {ed.lstFiles, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
     End Sub
 
+    ''' <summary>What the list offers for a drag of this data.</summary>
+    Private Shared Function Entered(ByVal ed As CyreVio.DialogPlayListEditor, ByVal data As DataObject) As DragDropEffects
+        Dim args As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Dim handler As Reflection.MethodInfo = ed.GetType().GetMethod("lstFiles_DragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        handler.Invoke(ed, {ed.lstFiles, args})
+        Return args.Effect
+    End Function
+
     Private Shared Function StoredPlayList() As CyreVio.PlayListObj
         Return CyreVio.PlayerDataObj.Instance().GetPlayListObj("127.0.0.2")
     End Function
@@ -30,10 +38,13 @@ Public Class PlayListTests
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2"))
                    Dim steps As New List(Of String())
+                   Dim offers As New List(Of DragDropEffects)
                    UI.Handle(Of CyreVio.DialogPlayListEditor)(
                        Sub(ed)
                            ed.cbFullPath.Checked = False
                            ed.btnBrowse.PerformClick()
+                           offers.Add(Entered(ed, New DataObject(DataFormats.Text, a)))
+                           offers.Add(Entered(ed, New DataObject(DataFormats.FileDrop, {a, spaced})))
                            Drop(ed, a, spaced)
                            Clipboard.SetText(pic)
                            ed.PasteToolStripMenuItem.PerformClick()
@@ -61,6 +72,7 @@ Public Class PlayListTests
                    UI.Click("OK")
                    UI.Click("OK")
                    main.btnEditPlayList.PerformClick()
+                   Assert.Equal("None Copy", String.Join(" ", offers))
                    Assert.Equal({"b.mpg", "a.mpg", "pic.jpg"}, steps(0))
                    Assert.Equal({"a.mpg", "b.mpg", "pic.jpg"}, steps(1))
                    Assert.Equal({"pic.jpg", "b.mpg", "a.mpg"}, steps(2))
@@ -123,6 +135,7 @@ Public Class PlayListTests
                            ed.btnOPEN.PerformClick()
                            reopened = Shown(ed)
                            ed.btnClearAll.PerformClick()
+                           ed.cboxImageDuration.Text = "ten"
                            ed.btnCancel.PerformClick()
                            ed.btnCancel.PerformClick()
                            result = ed.DialogResult
@@ -158,6 +171,7 @@ Public Class PlayListTests
                                                            w.tbFolder.Text = ""
                                                            w.btnWriteCFCard.PerformClick()
                                                            w.tbFolder.Text = card
+                                                           w.btnBrowse.PerformClick()
                                                            w.btnWriteCFCard.PerformClick()
                                                            UI.Pump(20000, Function() w.btnExit.Enabled)
                                                            log = w.tbMessages.Text

@@ -44,6 +44,18 @@ Public Class PlayerDataTests
         Dim reordered As CyreVio.PlayListObj = CyreVio.PlayListObj.DeSerialize(plo.Serialize())
         reordered.PlayList.Reverse()
         Assert.False(plo.Equals(reordered))
+        Dim clone As CyreVio.PlayListObj = plo.Clone()
+        clone.PlayList.Add("/m/b.mpg")
+        Assert.Equal(2, plo.PlayList.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveDuplicatesKeepsOneItemThatDiffersInPathAndSize()
+        Dim files As New CyreVio.SmartFileList
+        files.Add("/m/a.mpg", 10)
+        files.Add("/n/a.mpg", 20)
+        files.RemoveDuplicates(False, False)
+        Assert.Equal({"/m/a.mpg", "/n/a.mpg"}, files.List.Select(Function(f) f.FullName))
     End Sub
 
 End Class

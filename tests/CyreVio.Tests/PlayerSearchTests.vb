@@ -22,6 +22,19 @@ Public Class PlayerSearchTests
         Assert.True(completed)
         Assert.Equal({"192.168.77.10 00E04C770010", "192.168.77.20 00E04C770020"},
                      search.IPMacPairList.Select(Function(p) p.IP & " " & p.MAC).OrderBy(Function(s) s))
+
+        ' The same object searches again. A search cancelled at once leaves its addresses, the
+        ' players' among them, out of the next one, which scans loopback alone and finds nobody.
+        finished.Reset()
+        search.PerformIPSearch({"127.0.0.1", "192.168.77.1"}, "00E04C77????")
+        search.CancelIPSearch()
+        Assert.True(finished.WaitOne(60000))
+        Assert.False(completed)
+        finished.Reset()
+        search.PerformIPSearch("127.0.0.1", "00E04C77????")
+        Assert.True(finished.WaitOne(60000))
+        Assert.True(completed)
+        Assert.Empty(search.IPMacPairList)
     End Sub
 
 End Class

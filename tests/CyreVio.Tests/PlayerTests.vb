@@ -52,7 +52,11 @@ Public Class PlayerTests
                        Assert.Equal("image", File.ReadAllText(Path.Combine(disk, "pic.jpg")))
                        Assert.True(File.Exists(Path.Combine(disk, "old.mpg")))
                        Assert.Equal("/a.mpg" & vbLf & "/pic.jpg 10" & vbLf, File.ReadAllText(Path.Combine(disk, "play.lst")))
-                       Dim again As String = StatusOf(Sub() main.btnLoadPlayer.PerformClick())
+                       Dim ops As New CyreVio.PlayerOpsHD300ZX()
+                       ops.Initialize("", CyreVio.My.MySettings.Default.httpServerPort)
+                       Dim started As Boolean
+                       Dim again As String = StatusOf(Sub() started = ops.Download(New List(Of CyreVio.PlayerObj) From {New CyreVio.PlayerObj("Lobby", "127.0.0.2", CyreVio.PlayerDataObj.Instance().GetPlayListObj("127.0.0.2"))}))
+                       Assert.True(started)
                        Assert.Contains("No files to download", again)
                        Assert.Contains("is up-to-date with current play list", StatusOf(Sub() main.btnPlayerStatus.PerformClick()))
                        SetPlayList("127.0.0.2", Path.Combine(source, "a.mpg"))
