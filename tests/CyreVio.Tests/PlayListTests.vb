@@ -12,19 +12,17 @@ Public Class PlayListTests
         Return ed.lstFiles.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
     End Function
 
-    Friend Shared Sub Drop(ByVal ed As CyreVio.DialogPlayListEditor, ByVal ParamArray files() As String)
-        Dim data As New DataObject(DataFormats.FileDrop, files)
-        Dim handler As Reflection.MethodInfo = ed.GetType().GetMethod("lstFiles_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        handler.Invoke(ed, {ed.lstFiles, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
-    End Sub
-
-    ''' <summary>What the list offers for a drag of this data.</summary>
-    Private Shared Function Entered(ByVal ed As CyreVio.DialogPlayListEditor, ByVal data As DataObject) As DragDropEffects
+    ''' <summary>Raises the list's drag handler of this name for the data; returns the effect it leaves.</summary>
+    Private Shared Function Drag(ByVal ed As CyreVio.DialogPlayListEditor, ByVal handlerName As String, ByVal data As DataObject) As DragDropEffects
         Dim args As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
-        Dim handler As Reflection.MethodInfo = ed.GetType().GetMethod("lstFiles_DragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim handler As Reflection.MethodInfo = ed.GetType().GetMethod(handlerName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         handler.Invoke(ed, {ed.lstFiles, args})
         Return args.Effect
     End Function
+
+    Friend Shared Sub Drop(ByVal ed As CyreVio.DialogPlayListEditor, ByVal ParamArray files() As String)
+        Drag(ed, "lstFiles_DragDrop", New DataObject(DataFormats.FileDrop, files))
+    End Sub
 
     Private Shared Function StoredPlayList() As CyreVio.PlayListObj
         Return CyreVio.PlayerDataObj.Instance().GetPlayListObj("127.0.0.2")
@@ -43,8 +41,8 @@ Public Class PlayListTests
                        Sub(ed)
                            ed.cbFullPath.Checked = False
                            ed.btnBrowse.PerformClick()
-                           offers.Add(Entered(ed, New DataObject(DataFormats.Text, a)))
-                           offers.Add(Entered(ed, New DataObject(DataFormats.FileDrop, {a, spaced})))
+                           offers.Add(Drag(ed, "lstFiles_DragEnter", New DataObject(DataFormats.Text, a)))
+                           offers.Add(Drag(ed, "lstFiles_DragEnter", New DataObject(DataFormats.FileDrop, {a, spaced})))
                            Drop(ed, a, spaced)
                            Clipboard.SetText(pic)
                            ed.PasteToolStripMenuItem.PerformClick()
