@@ -110,7 +110,7 @@ Public Class DialogConfigure
 
         Dim mycfg As HD300ZXConfig = CType(PropertyGrid1.SelectedObject, HD300ZXConfig)
         ' Players get LF line endings. Files written by btnSaveFile_Click use CRLF.
-        Dim mystring As String = mycfg.ExportString(Chr(10))
+        Dim mystring As String = mycfg.ExportString(vbLf)
 
         ' Only the title marks an unedited default, so a default renamed by saving a template is
         ' sent without this prompt.

@@ -39,7 +39,7 @@ Public Class DialogSelectPlayer
         For Each dro In Main.DataSet1.Tables("tbl_player").Rows
             player = New PlayerObj(dro.Item(1).ToString, dro.Item(0).ToString)
             ' The list is sorted, so items are ordered by the text this format produces.
-            player.ToStringFormat = 1
+            player.ToStringFormat = PlayerObj.FORMAT_NAME_ONLY
             clbPlayers.Items.Add(player)
         Next
 

@@ -45,7 +45,7 @@ Public Class DialogWriteCF
     parms.folderPath = Me.tbFolder.Text
     parms.playList = m_plo
     Me.tbMessages.Clear()
-    Me.AddMessage("Starting copy operation" + Chr(13) + Chr(10))
+    Me.AddMessage("Starting copy operation" & vbCrLf)
     LoaderInst.PerformAction("COPY_TO_FOLDER", parms)
 
   End Sub
@@ -73,9 +73,9 @@ Public Class DialogWriteCF
         Next
         Me.tbMessages.ResetText()
         Me.tbMessages.Lines = collection.ToArray()
-        Me.tbMessages.AppendText(msg + Chr(13) & Chr(10))
+        Me.tbMessages.AppendText(msg & vbCrLf)
       Else
-        Me.tbMessages.AppendText(msg + Chr(13) & Chr(10))
+        Me.tbMessages.AppendText(msg & vbCrLf)
       End If
 
     End If

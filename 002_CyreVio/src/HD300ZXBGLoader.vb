@@ -210,7 +210,7 @@ Public Class HD300ZXBGLoader
     End Sub
     Private Sub StartCommander()
         m_Commander = New TFTPCommander()
-        m_Commander.StatusReportingLevel = 1
+        m_Commander.StatusReportingLevel = TFTPCommander.SL_DEBUG
         AddHandler m_Commander.Complete, New TFTPCommander.CompleteEventHandler(AddressOf CommanderCompleteEvent)
         AddHandler m_Commander.StatusUpdate, New TFTPCommander.StatusUpdateEventHandler(AddressOf CommanderStatusEvent)
     End Sub

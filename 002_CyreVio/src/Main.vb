@@ -84,7 +84,7 @@ Public Class Main
         For Each tp As TreeNode In TreeView1.Nodes
 
             If tp.Text = "Media Players" Then
-                tn = tp.Nodes.Add(p.ToString(1))
+                tn = tp.Nodes.Add(p.ToString(PlayerObj.FORMAT_NAME_ONLY))
                 tn.Tag = p
                 tn.ContextMenuStrip = ContextMenuStrip2
                 tn.ImageIndex = TreeNodeImgIndex.NoComm
@@ -106,7 +106,7 @@ Public Class Main
         For Each tp As TreeNode In TreeView1.Nodes
             For Each tn In tp.Nodes
                 If p.IPAddress = CType(tn.Tag, PlayerObj).IPAddress Then
-                    tn.Text = p.ToString(1)
+                    tn.Text = p.ToString(PlayerObj.FORMAT_NAME_ONLY)
                     tn.Tag = p
                     Exit For
                 End If
@@ -159,7 +159,7 @@ Public Class Main
             If tp.Text = "Media Players" Then
 
                 For Each p As PlayerObj In plist
-                    tn = tp.Nodes.Add(p.ToString(1))
+                    tn = tp.Nodes.Add(p.ToString(PlayerObj.FORMAT_NAME_ONLY))
                     tn.Tag = p
                     tn.ContextMenuStrip = ContextMenuStrip2
                     tn.ImageIndex = TreeNodeImgIndex.NoComm

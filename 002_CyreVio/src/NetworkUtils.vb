@@ -997,12 +997,12 @@ Failed:
         ' Property: ProtocolType
         Public ReadOnly Property ProtocolType() As Protocol
             Get
-                ' Only 6 and 17 are recognized. An ICMP reply (protocol 1) reports Unknown.
-                If byProtocol = 6 Then
+                ' Only TCP and UDP are recognized. An ICMP reply (protocol 1) reports Unknown.
+                If byProtocol = Protocol.TCP Then
                     Return Protocol.TCP
                 End If
 
-                If byProtocol = 17 Then
+                If byProtocol = Protocol.UDP Then
                     Return Protocol.UDP
                 End If
 
