@@ -55,10 +55,10 @@ Public Class DialogCheckForUpdates
                     Me.LinkLabel1.Text = obj.installer
                     Dim idx As Integer = obj.description.IndexOf(vbCrLf)
                     tbDescription.Text = obj.description
-                    lblVersions.Text = "Current version: " + localvstr.ToString() + "   New version: " + obj.update_version
+                    lblVersions.Text = "Current version: " + localvstr + "   New version: " + obj.update_version
                 Else
                     lblResult.Text = "No update available."
-                    lblVersions.Text = "Current version: " + localvstr.ToString()
+                    lblVersions.Text = "Current version: " + localvstr
                 End If
             Else
                 lblResult.Text = "Update connection error"

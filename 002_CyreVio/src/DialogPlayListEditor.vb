@@ -224,7 +224,7 @@ Public Class DialogPlayListEditor
         If Clipboard.GetDataObject() IsNot Nothing AndAlso Clipboard.GetDataObject().GetDataPresent(DataFormats.FileDrop) Then
 
             ' Display the list of items from the FileDrop format.
-            For Each s In CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), Object)
+            For Each s In Clipboard.GetDataObject().GetData(DataFormats.FileDrop)
 
                 ' Display file name.
                 AddListBoxItem(s)
@@ -238,9 +238,9 @@ Public Class DialogPlayListEditor
 
             ' Only CR splits lines; the trim below strips the LF left at the start of each piece,
             ' so "a.mpg" CR LF "b.jpg" yields "a.mpg" and "b.jpg".
-            strFiles = s.Split(Convert.ToChar(Cr))
+            strFiles = s.Split(Cr)
             For Each s In strFiles
-                s = s.Trim(Convert.ToChar(Cr), Convert.ToChar(Lf), Convert.ToChar(" "))
+                s = s.Trim(Cr, Lf, " "c)
                 ' Blank pieces, such as the leading empty line that Copy writes, are skipped.
                 ' Names with spaces are dropped here without any message.
                 If s.Length Then AddListBoxItem(s)

@@ -1575,7 +1575,7 @@ Public Class HD300ZXBGLoader
         If My.Settings.httpServerPort <> "80" Then
             Return "http://" & IPString & ":" & My.Settings.httpServerPort
         Else
-            Return "http://" & IPString.ToString
+            Return "http://" & IPString
         End If
     End Function
     Private Function AutoDetectServerIP(ByVal PlayerIP As String, ByRef IPString As String) As Boolean

@@ -203,7 +203,7 @@ Failed:
             recordCount = Marshal.ReadInt32(pTable)
 
             ' read pointer to start of record array
-            recordPtr = New IntPtr(pTable.ToInt64() + Marshal.SizeOf(CType(recordCount, Integer)))
+            recordPtr = New IntPtr(pTable.ToInt64() + Marshal.SizeOf(recordCount))
 
             ' With a record count of 0 this makes an empty array, the loop is skipped and the
             ' returned list is empty.
@@ -889,7 +889,7 @@ Failed:
                 utmp = binaryReader.ReadUInt32()
                 uiSourceIPAddress = utmp
 
-                uiDestinationIPAddress = CUInt(binaryReader.ReadUInt32())
+                uiDestinationIPAddress = binaryReader.ReadUInt32()
 
                 ' The lower four bits of the first byte hold the header length
                 byHeaderLength = byVersionAndHeaderLength
@@ -922,11 +922,11 @@ Failed:
         Public ReadOnly Property Version() As String
             Get
                 ' We have to right shift by four to bring the version in the lsb
-                If CInt(byVersionAndHeaderLength >> 4) = 4 Then
+                If (byVersionAndHeaderLength >> 4) = 4 Then
                     Return "IP v4"
                 End If
 
-                If CInt(byVersionAndHeaderLength >> 4) = 6 Then
+                If (byVersionAndHeaderLength >> 4) = 6 Then
                     Return "IP v6"
                 End If
 
