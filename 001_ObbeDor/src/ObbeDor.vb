@@ -74,8 +74,6 @@ Public Class ConfigSettings
         'sectionGroup = "applicationSettings"
 
         Dim exeConfigFile As String = "CyreVio.My.MySettings"
-        Dim sSettingName As String = SettingName
-        Dim sNewValue As String = NewValue
 
 
         'Open the application configuration and get it's settings group
@@ -116,7 +114,6 @@ Public Class ConfigSettings
         'sectionGroup = "applicationSettings"
 
         Dim exeConfigFile As String = App & "Properties.Settings"
-        Dim sSettingName As String = SettingName
 
         'Open the application configuration and get it's settings group
         Dim map As New ExeConfigurationFileMap()

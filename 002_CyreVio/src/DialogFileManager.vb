@@ -132,7 +132,6 @@ Public Class DialogFileManager
         If (InvokeRequired) Then
             Invoke(New SetAutoModeMessagDelegate(AddressOf SetAutoModeMessage), eo)
         Else
-            Dim logLine As String = ""
             Select Case eo.EventType
                 ' State events are ignored here.
                 Case HD300ZXBGLoader.EventType.ETState
@@ -169,8 +168,6 @@ Public Class DialogFileManager
     End Sub
 
     Private Sub PopulateFileList(ByVal fl As SmartFileList)
-
-        Dim time As String = ""
 
         ' The list is cleared first, so an empty file list leaves the view empty.
         lvFilesOnPlayer.Items.Clear()

@@ -50,7 +50,6 @@ Public Class DialogIPSearch
         ProgressBar1.Value = 0
 
         Dim localIPs() As Net.IPAddress = NetworkUtils.GetLocalIPs()
-        Dim msg As String = ""
         ' With no local address there is nothing to scan, so restore the buttons and start no
         ' search.
         If localIPs.Length = 0 Then

@@ -301,10 +301,7 @@ Public Class DialogPlayListEditor
 
     Private Sub btnOPEN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOPEN.Click
 
-        Dim PlayerDescription As String = ""
-
         Dim oFDlg As New OpenFileDialog
-        Dim strFiles As New List(Of String)
 
         oFDlg.Filter = "List File (*.lst)|*.lst"
         If oFDlg.ShowDialog() <> DialogResult.OK Then
@@ -477,8 +474,6 @@ Public Class DialogPlayListEditor
     End Function
 
     Private Function WriteXMLPlayList(ByVal file As String) As Boolean
-        Dim bRetVal As Boolean = True
-
         Dim plo As PlayListObj = GetPlayListObj()
         Dim s As String = plo.Serialize()
         Return SaveTextToFile(s, file)
@@ -488,7 +483,6 @@ Public Class DialogPlayListEditor
     Private Sub btnBrowse_Click(ByVal sender As System.Object, _
                                 ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim oFDlg As New OpenFileDialog
-        Dim strFiles As New List(Of String)
 
         oFDlg.Filter = "Video and Image files |*.mpg;*.wmv;*.ts;*.mpeg;*.avi;*.mp1;*.mp2;*.mp3;*.mp4;*.m1v;*.m2v;*.mov;*.mpa;*.mpv;*.trp;*.divx;*.jpg" & _
         "|Video files |*.mpg;*.wmv;*.ts;*.mpeg;*.avi;*.mp1;*.mp2;*.mp3;*.mp4;*.m1v;*.m2v;*.mov;*.mpa;*.mpv;*.trp;*.divx|Image files (jpeg)| *.jpg;*.jpeg|All files|*.*"

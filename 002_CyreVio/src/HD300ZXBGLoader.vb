@@ -1045,11 +1045,6 @@ Public Class HD300ZXBGLoader
         Dim SFL As SmartFileList
         Dim FilesOnPlayer As FilesOnPlayerData
         Dim eCount As Integer
-        Dim bSuccess As Boolean = True
-        Dim trials As New List(Of Long)
-        Dim FilesToSend As New List(Of String)
-        Dim bFirstTry As Boolean = False
-        Dim TryNumber As Integer = 0
 
         RaiseLoaderEvent(EventType.ETMessage, p, "Get existing files on player " & p.PlayerName & " (" & p.IPAddress & ") ...", Nothing)
 
@@ -1679,7 +1674,6 @@ Public Class HD300ZXBGLoader
         If SFLExisting.Count Then
             RaiseLoaderEvent(EventType.ETMessage, Nothing, "Writing play list ..." & vbCrLf, Nothing)
             Dim D8PlayList As String = CreateWindowsCompatibleD8PlayList(SFLExisting, CFD.playList.ImageDuration)
-            Dim success As Boolean = False
             Dim pl As String = fixedFolderPath & "\play.lst"
             Try
                 Dim sw As New StreamWriter(pl)

@@ -81,7 +81,6 @@ Class NetworkUtils
             Return False
         Else
             Dim lRemoteMac As Long = 6 'not sure we need this.  protocol indepedant?
-            Dim bPhyAddrError As Boolean = False
 
             If SendARP(ipaRemoteIP.Address, 0, abMacAddr, lRemoteMac) <> NO_ERROR Then
                 Return False
@@ -99,8 +98,6 @@ Class NetworkUtils
         Dim l As Long
 
         '5 because its 0-5 = 6 parts to the MAC address
-        Dim x1, x2, x3, x4, x5, x6 As String
-
         ' Any runtime error returns the error text in place of a MAC rather than throwing.
         On Error GoTo Failed
 
@@ -338,7 +335,6 @@ Failed:
         Console.WriteLine("  Number of interfaces .................... : {0}", nics.Length)
         For Each adapter As NetworkInterface In nics
             Dim properties As IPInterfaceProperties = adapter.GetIPProperties()
-            Dim versions As String = ""
             Dim uniCast As UnicastIPAddressInformationCollection = properties.UnicastAddresses
             If uniCast IsNot Nothing Then
                 For Each uni As UnicastIPAddressInformation In uniCast
@@ -478,8 +474,6 @@ Failed:
             Dim nReceived As Integer, time_sent As Integer
             Dim packet As IcmpPacket
             Dim PacketSize As Integer
-            ' Holds our results for return
-            Dim results As Integer = 0
 
             ' Start with a bad return value
             nReceived = 0
@@ -611,7 +605,6 @@ Failed:
 
                     Console.WriteLine("Waiting FOR DATA")
 
-                    Dim flgs As SocketFlags = SocketFlags.None
                     ' Receive data using the socket(blocks)
                     Try
                         ' A raw ICMP socket hands back the reply with its IP header in front, which is
@@ -659,8 +652,7 @@ Failed:
             Finally
                 rawSocket.Close()
             End Try
-            results = rtt
-            Return results
+            Return rtt
 
         End Function
 
@@ -679,8 +671,6 @@ Failed:
              ByVal PacketSize As Integer, _
              ByVal PingData As Integer _
             ) As Integer
-            Dim cbReturn As Integer = 0
-
             ' The Buffer should be allocated.
             Dim Index As Integer = 0
             Dim sequenceBytes As Byte(), checkSumBytes As Byte(), identifierBytes As Byte(), typeBytes As Byte(), subcodeBytes As Byte()
@@ -723,14 +713,11 @@ Failed:
             If Index <> PacketSize Then
                 ' If there is an error in the length,
                 ' return SOCKET_ERROR (-1)
-                cbReturn = -1
-                Return cbReturn
+                Return SOCKET_ERROR
             End If
 
             ' Return the new packet size.
-            cbReturn = Index
-
-            Return cbReturn
+            Return Index
         End Function
 
         ''' <summary>
@@ -746,8 +733,6 @@ Failed:
             Dim counter As Integer = 0
 
             While size > 0
-
-                Dim val As UInt16 = buffer(counter)
 
                 ' The Integer cannot overflow here. The 20 words of a default packet add up to at
                 ' most 20 * 65535.
@@ -882,12 +867,9 @@ Failed:
                 sChecksum = IPAddress.NetworkToHostOrder(binaryReader.ReadInt16())
 
                 ' Oh boy..last but definitely not least the source and dest IPs
-                Dim utmp As UInt32
-
                 ' Source and destination are read without swapping, because the IPAddress(Long)
                 ' constructor takes the four bytes in the order they appear on the wire.
-                utmp = binaryReader.ReadUInt32()
-                uiSourceIPAddress = utmp
+                uiSourceIPAddress = binaryReader.ReadUInt32()
 
                 uiDestinationIPAddress = binaryReader.ReadUInt32()
 

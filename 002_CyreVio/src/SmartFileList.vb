@@ -93,8 +93,7 @@ Public Class SmartFileList
     End Function
 
     Public Overloads Function ToString(ByVal Format As String) As String
-        Dim str As String = ""
-        Return str
+        Return ""
     End Function
 
     Public ReadOnly Property Count() As Integer
@@ -225,8 +224,7 @@ Public Class SmartFileList
         If fl.List.Count <> List.Count Then
             Return -1
         End If
-        Dim start As Integer = 0
-        For i As Integer = start To List.Count - 1
+        For i As Integer = 0 To List.Count - 1
             If Not IgnorePath AndAlso fl.List(i).FullName <> List(i).FullName Then
                 Return -1
             End If

@@ -383,8 +383,6 @@ Public Class TFTPCommander
     End Sub
     Private Sub ReceiveMessage(ByVal rdata() As Byte, ByVal Address As String, ByVal Port As Integer)
         ' process the received data
-        Dim bData() As Byte
-        bData = rdata
         SyncLock Me
             ' An empty receive ends either direction and completes the command as a failure.
             If rdata.Length = 0 Then
@@ -404,7 +402,7 @@ Public Class TFTPCommander
             If Port = LastRemotePort Or LastRemotePort = Nothing Then
                 Dim msgMessage As TFTPMessage
 
-                msgMessage = objTFTP.ParseResponse(bData)
+                msgMessage = objTFTP.ParseResponse(rdata)
 
                 Select Case msgMessage.mType
                     Case TFTPParser.TFTPResponse.Ack

@@ -153,7 +153,6 @@ Public Class TFTPParser
         Dim lngStart As Long
         Dim strBlockNumber As String
         Dim fFile As FileInfo
-        Dim intCount As Integer
         Dim lngRead As Integer
 
         If lngBlock > 0 Then
@@ -219,7 +218,6 @@ Public Class TFTPParser
         Dim lngSize As Integer
         Dim lngModeSize As Integer
         Dim lngCount As Integer
-        Dim lngChar As Integer
 
         ' Mode must be NetASCII or Binary; any other value leaves bytTemp unallocated.
         Select Case mvarMode

@@ -28,8 +28,7 @@ Public Class Utilities
 
         ' Bytes above 0x7F decode to '?'.
         Dim encoding As New System.Text.ASCIIEncoding()
-        Dim s As String = encoding.GetString(dBytes)
-        Return s
+        Return encoding.GetString(dBytes)
 
     End Function
 
