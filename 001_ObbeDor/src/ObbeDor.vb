@@ -73,7 +73,7 @@ Public Class ConfigSettings
 
         'sectionGroup = "applicationSettings"
 
-        Dim exeConfigFile As String = "CyreVio.My.MySettings"
+        Dim sectionName As String = "CyreVio.My.MySettings"
 
 
         'Open the application configuration and get it's settings group
@@ -91,7 +91,7 @@ Public Class ConfigSettings
 
         'now find your particular setting through brute force
 
-        Dim clientSettings As ClientSettingsSection = DirectCast(sectionGroup.Sections(exeConfigFile), ClientSettingsSection)
+        Dim clientSettings As ClientSettingsSection = DirectCast(sectionGroup.Sections(sectionName), ClientSettingsSection)
 
         ' ForceSave makes Save write the section even when the direct XML edit below is not seen
         ' as a change.
@@ -113,7 +113,7 @@ Public Class ConfigSettings
 
         'sectionGroup = "applicationSettings"
 
-        Dim exeConfigFile As String = App & "Properties.Settings"
+        Dim sectionName As String = App & "Properties.Settings"
 
         'Open the application configuration and get it's settings group
         Dim map As New ExeConfigurationFileMap()
@@ -121,7 +121,7 @@ Public Class ConfigSettings
         Dim exeConfig As Configuration = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None)
         Dim sectionGroup As ConfigurationSectionGroup = exeConfig.GetSectionGroup("applicationSettings")
 
-        Dim clientSettings As ClientSettingsSection = DirectCast(sectionGroup.Sections(exeConfigFile), ClientSettingsSection)
+        Dim clientSettings As ClientSettingsSection = DirectCast(sectionGroup.Sections(sectionName), ClientSettingsSection)
 
         clientSettings.SectionInformation.ForceSave = True
         Dim element As SettingElement = clientSettings.Settings.Get(SettingName)

@@ -81,7 +81,7 @@ Public Class DialogCheckForUpdates
         mAllowClose = enable
     End Sub
 
-    Private Sub DialogPlayerScan_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub DialogCheckForUpdates_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not mAllowClose Then
             e.Cancel = True
         End If

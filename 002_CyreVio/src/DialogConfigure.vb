@@ -385,7 +385,7 @@ Public Class DialogConfigure
     End Sub
 
 
-    Private Sub OK_Button_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
         DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()

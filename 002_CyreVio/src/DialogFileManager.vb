@@ -97,7 +97,7 @@ Public Class DialogFileManager
         End If
     End Sub
 
-    Private Sub DialogAutoMode_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DialogFileManager_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If (mInitialMessage <> "") Then
             tbMessages.AppendText(mInitialMessage & vbCrLf)
         End If
@@ -127,10 +127,10 @@ Public Class DialogFileManager
     End Sub
 
 
-    Private Delegate Sub SetAutoModeMessagDelegate(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
-    Public Sub SetAutoModeMessage(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
+    Private Delegate Sub ShowLoaderEventDelegate(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
+    Public Sub ShowLoaderEvent(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
         If (InvokeRequired) Then
-            Invoke(New SetAutoModeMessagDelegate(AddressOf SetAutoModeMessage), eo)
+            Invoke(New ShowLoaderEventDelegate(AddressOf ShowLoaderEvent), eo)
         Else
             Select Case eo.EventType
                 ' State events are ignored here.
@@ -271,13 +271,13 @@ Public Class DialogFileManager
     Private Sub ExtStatusTlEvent(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
         Select Case eo.EventType
             ' Completion re-enables OK and allows the dialog to close. Every other event goes to
-            ' SetAutoModeMessage.
+            ' ShowLoaderEvent.
             Case HD300ZXBGLoader.EventType.ETOperationComplete
                 AddMessage(eo.Message)
                 EnableOKButton(True)
 
             Case Else
-                SetAutoModeMessage(eo)
+                ShowLoaderEvent(eo)
         End Select
 
     End Sub

@@ -25,7 +25,7 @@ Public Class HD300ZXBGLoader
 
     Private m_bCommandSetActive As Integer
     Private m_bCommandError As Boolean
-    Private m_bCommandMessage As String
+    Private m_CommandMessage As String
 
     Private m_bBusy As Integer
     Private CommandQueue As BlockingQueue
@@ -423,7 +423,7 @@ Public Class HD300ZXBGLoader
                 End If
             End While
             If m_bCommandError = True Then
-                RaiseLoaderEvent(EventType.ETOperationComplete, po, m_bCommandMessage, New CompleteStatus(1, False))
+                RaiseLoaderEvent(EventType.ETOperationComplete, po, m_CommandMessage, New CompleteStatus(1, False))
                 Return
             End If
             If Me.IsCanceled() Then
@@ -523,7 +523,7 @@ Public Class HD300ZXBGLoader
                 End If
             End While
             If m_bCommandError = True Then
-                RaiseLoaderEvent(EventType.ETOperationComplete, po, "ERROR: " & m_bCommandMessage, New CompleteStatus(1, True))
+                RaiseLoaderEvent(EventType.ETOperationComplete, po, "ERROR: " & m_CommandMessage, New CompleteStatus(1, True))
                 Return
             End If
             If Me.IsCanceled() Then
@@ -643,7 +643,7 @@ Public Class HD300ZXBGLoader
             End If
 
             If m_bCommandError = True Then
-                RaiseLoaderEvent(EventType.ETMessage, po, "ERROR: " & m_bCommandMessage & vbCrLf, Nothing)
+                RaiseLoaderEvent(EventType.ETMessage, po, "ERROR: " & m_CommandMessage & vbCrLf, Nothing)
                 Continue For
             End If
             SFL = ConvertD8FileListToObj(m_Commander.ReceivedString)
@@ -750,7 +750,7 @@ Public Class HD300ZXBGLoader
                 End If
             End While
             If m_bCommandError = True Then
-                RaiseLoaderEvent(EventType.ETMessage, po, "ERROR: " & m_bCommandMessage, Nothing)
+                RaiseLoaderEvent(EventType.ETMessage, po, "ERROR: " & m_CommandMessage, Nothing)
                 Continue For
             End If
             RaiseLoaderEvent(EventType.ETMessage, po, "Configuration successfully sent (now rebooting): " & po.PlayerName & "," & po.IPAddress & vbCrLf, Nothing)
@@ -796,9 +796,9 @@ Public Class HD300ZXBGLoader
             End While
             If m_bCommandError = True Then
                 If po.PlayerName.Length Then
-                    RaiseLoaderEvent(EventType.ETMessage, po, "ERROR " & m_bCommandMessage & ": " & po.PlayerName & ", " & po.IPAddress & vbCrLf, Nothing)
+                    RaiseLoaderEvent(EventType.ETMessage, po, "ERROR " & m_CommandMessage & ": " & po.PlayerName & ", " & po.IPAddress & vbCrLf, Nothing)
                 Else
-                    RaiseLoaderEvent(EventType.ETMessage, po, "ERROR " & m_bCommandMessage & ": " & po.IPAddress & vbCrLf, Nothing)
+                    RaiseLoaderEvent(EventType.ETMessage, po, "ERROR " & m_CommandMessage & ": " & po.IPAddress & vbCrLf, Nothing)
 
                 End If
             Else
@@ -847,9 +847,9 @@ Public Class HD300ZXBGLoader
                         End While
                         If m_bCommandError = True Then
                             If po.PlayerName.Length Then
-                                RaiseLoaderEvent(EventType.ETError, po, "ERROR " & m_bCommandMessage & ": " & po.PlayerName & ", " & po.IPAddress & vbCrLf, Nothing)
+                                RaiseLoaderEvent(EventType.ETError, po, "ERROR " & m_CommandMessage & ": " & po.PlayerName & ", " & po.IPAddress & vbCrLf, Nothing)
                             Else
-                                RaiseLoaderEvent(EventType.ETError, po, "ERROR " & m_bCommandMessage & ": " & po.IPAddress & vbCrLf, Nothing)
+                                RaiseLoaderEvent(EventType.ETError, po, "ERROR " & m_CommandMessage & ": " & po.IPAddress & vbCrLf, Nothing)
                             End If
                         Else
                             If po.PlayerName.Length Then
@@ -889,7 +889,7 @@ Public Class HD300ZXBGLoader
                 End If
             End While
             If m_bCommandError = True Then
-                RaiseLoaderEvent(EventType.ETOperationComplete, po, "ERROR: " & m_bCommandMessage, New CompleteStatus(0, False))
+                RaiseLoaderEvent(EventType.ETOperationComplete, po, "ERROR: " & m_CommandMessage, New CompleteStatus(0, False))
                 Return
             End If
             Dim newPo As New PlayerObj(po.PlayerName, po.IPAddress)
@@ -1591,7 +1591,7 @@ Public Class HD300ZXBGLoader
     ''' </summary>
     Private Sub CommanderCompleteEvent(ByVal err As Boolean, ByVal message As String)
         m_bCommandError = err
-        m_bCommandMessage = message
+        m_CommandMessage = message
         System.Threading.Interlocked.Exchange(m_bCommandSetActive, False)
     End Sub
     Private Sub CommanderStatusEvent(ByVal message As String)

@@ -25,7 +25,7 @@ Public Class Main
         NoComm = 6
     End Enum
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Copy user settings from assembly that was referenced in config file (FIX FOR VISTA)
         If My.Settings.ShouldUpgrade = True Then

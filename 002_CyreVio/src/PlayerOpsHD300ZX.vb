@@ -220,14 +220,14 @@ Public Class PlayerOpsHD300ZX
     End Sub
     ''' <summary>
     ''' Completion adds the final message and enables OK; every other event goes to
-    ''' SetAutoModeMessage.
+    ''' ShowLoaderEvent.
     ''' </summary>
     Private Sub FMTLEvent(ByVal eo As HD300ZXBGLoader.LoaderEventObj)
         If eo.EventType = HD300ZXBGLoader.EventType.ETOperationComplete Then
             DFileManager.AddMessage(eo.Message)
             DFileManager.EnableOKButton(True)
         Else
-            DFileManager.SetAutoModeMessage(eo)
+            DFileManager.ShowLoaderEvent(eo)
         End If
 
     End Sub
