@@ -3,7 +3,7 @@ Imports System.IO
 Public Class ConfigurationManagerTests
 
     <Fact>
-    Public Sub P13_TemplatesFilesAndTheOnePlayerReadRule()
+    Public Sub TemplatesFilesAndTheOnePlayerReadRule()
         Dim folder As String = UI.NewFolder()
         Dim cfgFile As String = Path.Combine(folder, "lobby.conf"), notes As String = Path.Combine(folder, "notes.txt")
         File.WriteAllText(notes, "not a configuration")

@@ -1,7 +1,7 @@
 Public Class HelpTests
 
     <Fact>
-    Public Sub P16_HelpFileShipsWithBothTopicsTheCodeNames()
+    Public Sub HelpFileShipsWithBothTopicsTheCodeNames()
         Dim programFolder As String = IO.Path.GetDirectoryName(New Uri(GetType(CyreVio.Main).Assembly.CodeBase).LocalPath)
         Dim helpFile As String = IO.Path.Combine(programFolder, "HelpFiles", "CCMQSHelp.chm")
         Dim content As String = Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(helpFile))
@@ -14,7 +14,7 @@ Public Class HelpTests
     End Sub
 
     <Fact>
-    Public Sub P16_PlayerSearchHelpButtonOpensTheViewerAtItsTopic()
+    Public Sub PlayerSearchHelpButtonOpensTheViewerAtItsTopic()
         Dim folder As String = UI.NewFolder()
         Dim viewer As String = IO.Path.Combine(folder, "viewer"), opened As String = IO.Path.Combine(folder, "opened")
         IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)

@@ -18,7 +18,7 @@ Public Class LicenceTests
     End Function
 
     <Fact>
-    Public Sub L1_InstallerRefusesMadeUpKeyAndMissingParameter()
+    Public Sub InstallerRefusesMadeUpKeyAndMissingParameter()
         UI.Run(Sub()
                    UI.Seen.Clear()
                    UI.Click("OK")
@@ -34,7 +34,7 @@ Public Class LicenceTests
     End Sub
 
     <Fact>
-    Public Sub P21_ExpiredEvaluationRefusesMadeUpKeyAndLimitsToOnePlayer()
+    Public Sub ExpiredEvaluationRefusesMadeUpKeyAndLimitsToOnePlayer()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    Dim settings As CyreVio.My.MySettings = CyreVio.My.MySettings.Default

@@ -1,7 +1,7 @@
 Public Class MainWindowTests
 
     <Fact>
-    Public Sub P1_StartShowsStoredPlayersAndSelectsTheFirst()
+    Public Sub StartShowsStoredPlayersAndSelectsTheFirst()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2", "Stage", "127.0.0.3"))
                    Assert.Equal(2, UI.TreePlayers().Count)
@@ -13,7 +13,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P1_StartWithNoPlayersDisablesThePlayerButtons()
+    Public Sub StartWithNoPlayersDisablesThePlayerButtons()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    Assert.Empty(UI.TreePlayers())
@@ -30,7 +30,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P3_AddPlayersRefusesBadIpAsksBeforeOverwritingAndKeepsThemAfterRestart()
+    Public Sub AddPlayersRefusesBadIpAsksBeforeOverwritingAndKeepsThemAfterRestart()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    UI.Handle(Of CyreVio.DialogAddPlayer)(Sub(d)
@@ -56,7 +56,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P3_AddingAtThePlayerLimitShowsTheLimit()
+    Public Sub AddingAtThePlayerLimitShowsTheLimit()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2"))
                    main.PlayerLimit = 1
@@ -68,7 +68,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P4_EditPlayerStoresNameAndDiskSize()
+    Public Sub EditPlayerStoresNameAndDiskSize()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2"))
                    UI.Handle(Of CyreVio.DialogEditPlayer)(Sub(d)
@@ -86,7 +86,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P5_DeleteAsksFirstAndContextMenuDeletesTheClickedPlayer()
+    Public Sub DeleteAsksFirstAndContextMenuDeletesTheClickedPlayer()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2", "Stage", "127.0.0.3"))
                    UI.Click("No")
@@ -108,7 +108,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P6_DeleteAllEmptiesTreeAndStoredList()
+    Public Sub DeleteAllEmptiesTreeAndStoredList()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2", "Stage", "127.0.0.3"))
                    UI.Click("Yes")
@@ -119,7 +119,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P15_SetupRefusesBadPortAndKeepsChosenServerIp()
+    Public Sub SetupRefusesBadPortAndKeepsChosenServerIp()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    UI.Handle(Of CyreVio.DialogSetup)(Sub(d)
@@ -148,7 +148,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P17_AboutShowsAssemblyInformation()
+    Public Sub AboutShowsAssemblyInformation()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    Dim shown() As String = Nothing
@@ -167,7 +167,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P19_ShowFullPathListsFullPathsInTheMainView()
+    Public Sub ShowFullPathListsFullPathsInTheMainView()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.2"))
                    Dim plo As New CyreVio.PlayListObj
@@ -181,7 +181,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub P20_ExitKeepsWindowSizeAndPlace()
+    Public Sub ExitKeepsWindowSizeAndPlace()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players())
                    main.Size = New Drawing.Size(640, 420)

@@ -29,7 +29,7 @@ Public Class PlayListTests
     End Function
 
     <Fact>
-    Public Sub P7_EditorAddsSortsMovesDeletesAndChecksImageDuration()
+    Public Sub EditorAddsSortsMovesDeletesAndChecksImageDuration()
         Dim folder As String = UI.NewFolder()
         Dim b As String = MakeFile(folder, "b.mpg"), a As String = MakeFile(folder, "a.mpg"), pic As String = MakeFile(folder, "pic.jpg")
         Dim spaced As String = MakeFile(folder, "my clip.mpg")
@@ -85,7 +85,7 @@ Public Class PlayListTests
     End Sub
 
     <Fact>
-    Public Sub P7_ContextMenuOffersPasteOnlyWhenSomethingIsCopied()
+    Public Sub ContextMenuOffersPasteOnlyWhenSomethingIsCopied()
         Dim folder As String = UI.NewFolder()
         Dim a As String = MakeFile(folder, "a.mpg"), b As String = MakeFile(folder, "b.mpg")
         UI.Run(Sub()
@@ -116,7 +116,7 @@ Public Class PlayListTests
     End Sub
 
     <Fact>
-    Public Sub P7_SaveOpenAndDiscardChanges()
+    Public Sub SaveOpenAndDiscardChanges()
         Dim folder As String = UI.NewFolder()
         Dim a As String = MakeFile(folder, "a.mpg")
         Dim listFile As String = Path.Combine(folder, "show.lst")
@@ -151,7 +151,7 @@ Public Class PlayListTests
     End Sub
 
     <Fact>
-    Public Sub P8_WriteToFolderCopiesFilesAndPlayListSkipsSameSizeAndCountsMissing()
+    Public Sub WriteToFolderCopiesFilesAndPlayListSkipsSameSizeAndCountsMissing()
         Dim source As String = UI.NewFolder(), card As String = UI.NewFolder()
         Dim plo As New CyreVio.PlayListObj
         plo.PlayList.AddRange({MakeFile(source, "a.mpg", "movie"), MakeFile(source, "pic.jpg", "image"), Path.Combine(source, "gone.mpg")})

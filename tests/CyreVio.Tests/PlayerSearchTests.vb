@@ -5,7 +5,7 @@
 Public Class PlayerSearchTests
 
     <Fact, Trait("Network", "testnet")>
-    Public Sub P14_SearchFindsThePlayersOfTheTestNetworkByTheirMac()
+    Public Sub SearchFindsThePlayersOfTheTestNetworkByTheirMac()
         Dim search As New CyreVio.IPSearch
         Dim finished As New Threading.ManualResetEvent(False)
         Dim completed As Boolean

@@ -34,7 +34,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P9_P10_LoadPlaySendsFilesAndPlayListThenStatusIsUpToDate()
+    Public Sub LoadPlaySendsFilesAndPlayListThenStatusIsUpToDate()
         Dim source As String = UI.NewFolder(), disk As String = UI.NewFolder()
         File.WriteAllText(Path.Combine(source, "a.mpg"), New String("m"c, 1500))
         File.WriteAllText(Path.Combine(source, "pic.jpg"), "image")
@@ -68,7 +68,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P9_CancelInTheStatusDialogStopsLoadPlay()
+    Public Sub CancelInTheStatusDialogStopsLoadPlay()
         Dim source As String = UI.NewFolder()
         File.WriteAllText(Path.Combine(source, "a.mpg"), "m")
         Dim device As New PlayerDevice.PlayerDevice("127.0.0.12", UI.NewFolder(), Factory())
@@ -95,7 +95,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P9_PlayerWithNoStandInEndsWithCommunicationError()
+    Public Sub PlayerWithNoStandInEndsWithCommunicationError()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Nobody", "127.0.0.9"))
                    SetPlayList("127.0.0.9", "/nothing/a.mpg")
@@ -105,7 +105,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P11_FileManagerListsFilesAndDeletesSelectedThenAll()
+    Public Sub FileManagerListsFilesAndDeletesSelectedThenAll()
         Dim disk As String = UI.NewFolder()
         File.WriteAllText(Path.Combine(disk, "x.mpg"), New String("x"c, 2000))
         File.WriteAllText(Path.Combine(disk, "y.jpg"), "yy")
@@ -151,7 +151,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P13_ConfigureNowSetsWhatTheProgramNeedsThenFindsNothingToChange()
+    Public Sub ConfigureNowSetsWhatTheProgramNeedsThenFindsNothingToChange()
         Dim device As New PlayerDevice.PlayerDevice("127.0.0.4", UI.NewFolder(), Factory())
         Try
             UI.Run(Sub()
@@ -175,7 +175,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P13_ReadFromPlayerFillsTheGridAndSendChangesThePlayersSettings()
+    Public Sub ReadFromPlayerFillsTheGridAndSendChangesThePlayersSettings()
         Dim device As New PlayerDevice.PlayerDevice("127.0.0.5", UI.NewFolder(), Factory())
         Try
             UI.Run(Sub()
@@ -204,7 +204,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P2_IdleStatusShowsThePlayerFound()
+    Public Sub IdleStatusShowsThePlayerFound()
         UI.Run(Sub()
                    Dim main As CyreVio.Main = UI.StartMain(UI.Players("Lobby", "127.0.0.6"))
                    Dim node As TreeNode = main.TreeView1.Nodes(0).Nodes(0)
@@ -214,7 +214,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P3_OkInTheConfigurationOfferConfiguresTheNewPlayer()
+    Public Sub OkInTheConfigurationOfferConfiguresTheNewPlayer()
         Dim device As New PlayerDevice.PlayerDevice("127.0.0.7", UI.NewFolder(), Factory())
         Try
             UI.Run(Sub()
@@ -237,7 +237,7 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub P12_MultiPlayerAssignsLoadsChecksAndConfiguresCheckedPlayers()
+    Public Sub MultiPlayerAssignsLoadsChecksAndConfiguresCheckedPlayers()
         Dim source As String = UI.NewFolder(), diskA As String = UI.NewFolder(), diskB As String = UI.NewFolder()
         Dim clip As String = Path.Combine(source, "clip.mpg")
         File.WriteAllText(clip, "clip")

@@ -24,7 +24,7 @@ Public Class UpdateTests
     End Function
 
     <Fact>
-    Public Sub P18_NewerVersionOnTheServerIsOffered()
+    Public Sub NewerVersionOnTheServerIsOffered()
         Dim port As Integer = FreePort()
         Dim server As New UpdateServer.UpdateServer(port, "99.1.0.0", "http://127.0.0.1/setup.exe", "Faster loading")
         Try
@@ -41,7 +41,7 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub P18_NoServerShowsConnectionError()
+    Public Sub NoServerShowsConnectionError()
         UI.Run(Sub()
                    Dim shown() As String = CheckForUpdates("http://127.0.0.1:" & FreePort())
                    Assert.Equal("Update connection error", shown(0))
