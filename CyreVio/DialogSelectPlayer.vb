@@ -26,7 +26,7 @@ Public Class DialogSelectPlayer
 
     Private Sub DialogSelectPlayer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A preset address is kept; only a dialog with none starts from an empty one.
-        If m_SelectedPlayerIP Is Nothing Then m_SelectedPlayerIP = New String("")
+        If m_SelectedPlayerIP Is Nothing Then m_SelectedPlayerIP = ""
 
         FillPlayerList()
     End Sub
